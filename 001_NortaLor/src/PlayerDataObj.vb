@@ -109,7 +109,7 @@ Public Class PlayerDataObj
             rows(0).Item("Play List") = plo.Serialize()
         End If
         ' The whole DataSet is written to the ipData setting, even when no row matched the IP.
-        My.Settings.ipData = ConvertDataSetToXML(ds)
+        My.Settings.ipData = Utilities.ConvertDataSetToXML(ds)
     End Sub
     Public Sub DeletePlayer(ByVal ip As String)
         Dim selectString As String = "[IP Address]=" & "'" & Replace(ip, "'", "''") & "'"
@@ -182,7 +182,7 @@ Public Class PlayerDataObj
         If rows.Length <> 0 Then
             rows(0).Item("Last Play List") = plo.Serialize()
         End If
-        My.Settings.ipData = ConvertDataSetToXML(ds)
+        My.Settings.ipData = Utilities.ConvertDataSetToXML(ds)
     End Sub
 
     Public Sub DeleteAllPlayers()

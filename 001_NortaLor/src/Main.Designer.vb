@@ -26,6 +26,7 @@ Partial Class Main
         Me.PlayersToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.HelpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.RegisterToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.PanelLeft = New System.Windows.Forms.Panel
         Me.TreeView1 = New System.Windows.Forms.TreeView
         Me.Splitter1 = New System.Windows.Forms.Splitter
@@ -45,6 +46,7 @@ Partial Class Main
         Me.Label4 = New System.Windows.Forms.Label
         Me.tbServerPort = New System.Windows.Forms.TextBox
         Me.HelpProvider1 = New System.Windows.Forms.HelpProvider
+        Me.RegisterTimer = New System.Windows.Forms.Timer(Me.components)
         Me.MenuStrip1.SuspendLayout()
         Me.PanelLeft.SuspendLayout()
         Me.PanelMain.SuspendLayout()
@@ -83,8 +85,18 @@ Partial Class Main
         '
         'HelpToolStripMenuItem
         '
+        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RegisterToolStripMenuItem})
         Me.HelpToolStripMenuItem.Name = "HelpToolStripMenuItem"
         Me.HelpToolStripMenuItem.Text = "&Help"
+        '
+        'RegisterToolStripMenuItem
+        '
+        Me.RegisterToolStripMenuItem.Name = "RegisterToolStripMenuItem"
+        Me.RegisterToolStripMenuItem.Text = "&Register..."
+        '
+        'RegisterTimer
+        '
+        Me.RegisterTimer.Interval = 1000
         '
         'PanelLeft
         '
@@ -269,6 +281,8 @@ Partial Class Main
     Friend WithEvents PlayersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegisterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RegisterTimer As System.Windows.Forms.Timer
     Friend WithEvents PanelLeft As System.Windows.Forms.Panel
     Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter

@@ -28,6 +28,48 @@ Public Class Main
         tbServerIP.Text = My.Settings.HTTPServerIP
         tbServerPort.Text = My.Settings.httpServerPort
         PopulateTreeView()
+
+        If Not IsRegistered() Then
+            ' The evaluation starts on the first day the program runs unregistered, kept once.
+            If My.Settings.esd = 0 Then
+                My.Settings.esd = Today.Ticks
+                My.Settings.Save()
+            End If
+            ' The first reminder comes from the timer's first tick, once the window is up.
+            RegisterTimer.Start()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Registered when OptionCode holds one of the two codes DialogRegister stores.
+    ''' </summary>
+    Private Function IsRegistered() As Boolean
+        Return My.Settings.OptionCode = "43AS2" OrElse My.Settings.OptionCode = "65CE1"
+    End Function
+
+    ''' <summary>
+    ''' Opens DialogRegister with the days of the evaluation left, counted from the first day kept
+    ''' in esd; none left means it has expired.
+    ''' </summary>
+    Private Sub ShowRegister()
+        Dim daysLeft As Integer = EXPIRE_DAYS - (Today - New Date(My.Settings.esd)).Days
+        Dim dialog As New DialogRegister
+        dialog.SetLimitedMessage(daysLeft <= 0, daysLeft)
+        dialog.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Reminds an unregistered user once the window is up and then every hour until registered.
+    ''' </summary>
+    Private Sub RegisterTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles RegisterTimer.Tick
+        RegisterTimer.Stop()
+        RegisterTimer.Interval = 3600000
+        ShowRegister()
+        If Not IsRegistered() Then RegisterTimer.Start()
+    End Sub
+
+    Private Sub RegisterToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RegisterToolStripMenuItem.Click
+        ShowRegister()
     End Sub
 
     Private Sub Main_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
@@ -60,7 +102,11 @@ Public Class Main
         Return CType(TreeView1.SelectedNode.Tag, PlayerObj)
     End Function
 
+    ''' <summary>
+    ''' The limits DialogRegister's Later message states: 1 player unregistered, 25 registered.
+    ''' </summary>
     Private Function PlayerLimit() As Integer
+        If IsRegistered() Then Return 25
         Return 1
     End Function
 

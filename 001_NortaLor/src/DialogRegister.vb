@@ -30,7 +30,7 @@ Public Class DialogRegister
         Dim dialog As New DialogLongMessage
         Dim msg As String
 
-        msg = "This product is not registered. Functionality is limited as follows:" & vbCrLf & vbCrLf & _
+        msg = "This poduct is not registered. Functionality is limited as follows:" & vbCrLf & vbCrLf & _
             "Not Registered:  " & EXPIRE_DAYS & " day evaluation, Player limit = " & "1" & vbCrLf & vbCrLf & _
                 "Registered:  Unlimited use, Player limit = " & "25"
 

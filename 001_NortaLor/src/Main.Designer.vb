@@ -27,6 +27,7 @@ Partial Class Main
         Me.ToolsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.HelpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.RegisterToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.CheckForUpdatesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.PanelLeft = New System.Windows.Forms.Panel
         Me.TreeView1 = New System.Windows.Forms.TreeView
         Me.Splitter1 = New System.Windows.Forms.Splitter
@@ -85,7 +86,7 @@ Partial Class Main
         '
         'HelpToolStripMenuItem
         '
-        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RegisterToolStripMenuItem})
+        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RegisterToolStripMenuItem, Me.CheckForUpdatesToolStripMenuItem})
         Me.HelpToolStripMenuItem.Name = "HelpToolStripMenuItem"
         Me.HelpToolStripMenuItem.Text = "&Help"
         '
@@ -97,6 +98,11 @@ Partial Class Main
         'RegisterTimer
         '
         Me.RegisterTimer.Interval = 1000
+        '
+        'CheckForUpdatesToolStripMenuItem
+        '
+        Me.CheckForUpdatesToolStripMenuItem.Name = "CheckForUpdatesToolStripMenuItem"
+        Me.CheckForUpdatesToolStripMenuItem.Text = "Check for &updates"
         '
         'PanelLeft
         '
@@ -283,6 +289,7 @@ Partial Class Main
     Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RegisterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RegisterTimer As System.Windows.Forms.Timer
+    Friend WithEvents CheckForUpdatesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PanelLeft As System.Windows.Forms.Panel
     Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter

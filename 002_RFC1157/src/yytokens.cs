@@ -5,6 +5,69 @@ using RFC1157;
 /// object. The return type is object so that every factory has the same signature.
 /// </summary>
 public class yytokens : YyLexer {
+  /// <summary>
+  /// The lexer's rules. Keywords come before ID, so a keyword beats a name of the same length;
+  /// OBJECT-TYPE and its kin name the macros that make a definition. A quoted string's token text
+  /// is what lies between the quotes. Numbers up to 4294967295 make UNSIGNED_1 and negative ones
+  /// of up to nine digits Integer_1; longer ones, found only in ranges, make plain tokens.
+  /// </summary>
+  public yytokens(ErrorHandler eh) {
+    erh = eh;
+    Rule(@"\s+", null);
+    Rule(@"--[^\r\n]*", null);
+    Rule("DEFINITIONS", DEFINITIONS_factory);
+    Rule("BEGIN", BEGIN_factory);
+    Rule("END", END_factory);
+    Rule("IMPORTS", IMPORTS_factory);
+    Rule("EXPORTS", EXPORTS_factory);
+    Rule("FROM", FROM_factory);
+    Rule("OBJECT", OBJECT_factory);
+    Rule("TRAP-TYPE", TRAP_factory);
+    Rule("TEXTUAL-CONVENTION", CONVENTION_factory);
+    Rule("DESCRIPTION", DESCRIPTION_factory);
+    Rule("SIZE", SIZE_factory);
+    Rule("STATUS", STATUS_factory);
+    Rule("SYNTAX", SYNTAX_factory);
+    Rule("ACCESS|MAX-ACCESS|MIN-ACCESS", ACCESS_factory);
+    Rule("SEQUENCE", SEQUENCE_factory);
+    Rule("MODULE", MODULE_factory);
+    Rule("MACRO", MACRO_factory);
+    Rule("OF", OF_factory);
+    Rule("GROUP", GROUP_factory);
+    Rule("LAST-UPDATED", LASTUPDATED_factory);
+    Rule("ORGANIZATION", ORGANIZATION_factory);
+    Rule("CONTACT-INFO", CONTACTINFO_factory);
+    Rule("REVISION", REVISION_factory);
+    Rule("INDEX", INDEX_factory);
+    Rule("OBJECTS", OBJECTS_factory);
+    Rule("MANDATORY-GROUPS", MANDATORYGROUPS_factory);
+    Rule("UNITS", UNITS_factory);
+    Rule("DEFVAL", DEFVAL_factory);
+    Rule("REFERENCE", REFERENCE_factory);
+    Rule("NOTIFICATIONS", NOTIFICATIONS_factory);
+    Rule("DISPLAY-HINT", DISPLAYHINT_factory);
+    Rule("VARIABLES", VARIABLES_factory);
+    Rule("ENTERPRISE", ENTERPRISE_factory);
+    Rule("AUGMENTS", AUGMENTS_factory);
+    Rule("OBJECT-TYPE|OBJECT-IDENTITY|NOTIFICATION-TYPE|OBJECT-GROUP|NOTIFICATION-GROUP", OBJECTATTRIBUTE_factory);
+    Rule("IMPLIED", IMPLIED_factory);
+    Rule("MODULE-IDENTITY|MODULE-COMPLIANCE|AGENT-CAPABILITIES", NAMEDMODULE_factory);
+    Rule("WRITE-SYNTAX", WRITESYNTAX_factory);
+    Rule("TRUE", TRUE_factory);
+    Rule("FALSE", FALSE_factory);
+    Rule("::=", IS_factory);
+    Rule(@"\.\.", TO_factory);
+    Rule(@"\|", OR_factory);
+    Rule(@"[A-Za-z][A-Za-z0-9_]*(?:-[A-Za-z0-9_]+)*", ID_1_factory);
+    Rule(@"0*(?:[0-9]{1,9}|[1-3][0-9]{9}|4[01][0-9]{8}|42[0-8][0-9]{7}|429[0-3][0-9]{6}|4294[0-8][0-9]{5}"
+      + @"|42949[0-5][0-9]{4}|429496[0-6][0-9]{3}|4294967[01][0-9]{2}|42949672[0-8][0-9]|429496729[0-5])", UNSIGNED_1_factory);
+    Rule("[0-9]+", UNSIGNED_factory);
+    Rule("-[0-9]{1,9}", Integer_1_factory);
+    Rule("-[0-9]+", Integer_factory);
+    Rule("\"(?<yytext>[^\"]*)\"", STRING_1_factory);
+    Rule("'[0-9A-Fa-f]*'[HhBb]", STRING_factory);
+    Rule(@"[{}()\[\],;.:<>=@]", yyl => new TOKEN(yyl));
+  }
   //converters
    public static object ID_factory(Lexer yyl) {
         return new ID(yyl);

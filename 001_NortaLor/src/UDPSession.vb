@@ -60,13 +60,13 @@ Public Class UDPSession
         'setup receiver thread and start it
         tReceiver = New Thread(New ThreadStart(AddressOf ReceiverThread))
         ' The thread is not marked as background, so it keeps the process alive until StopSession
-        ' aborts it.
+        ' closes the socket.
         tReceiver.Start()
     End Sub
 
     ''' <summary>
     ''' Close and Unbind port
-    ''' Abort the receive thread
+    ''' The receive thread ends on the closed socket (aborting it crashes Mono)
     ''' </summary>
     Public Sub StopSession()
         UdpTimer.Enabled = False
@@ -76,7 +76,6 @@ Public Class UDPSession
         Receiver = Nothing
 
         myUdpClient.Close()
-        tReceiver.Abort()
     End Sub
 
     ''' <summary>
@@ -107,7 +106,8 @@ Public Class UDPSession
     Private Sub ReceiverThread()
         Dim ResponseData As Byte()
 
-        ' The loop never ends by itself; errors are reported and it keeps receiving.
+        ' The loop ends when StopSession closes the socket; other errors are reported and it keeps
+        ' receiving.
         While 1 = 1
             Dim RemoteIpEndPoint As New IPEndPoint(IPAddress.Parse("127.0.0.1"), 0) 'IPEndPoint object will allow us to read datagrams sent from any source.
             Try
@@ -120,6 +120,8 @@ Public Class UDPSession
                 'Debug code
                 Console.WriteLine("UDPSession: Received message from " & RemoteIpEndPoint.Address.ToString & " on their port number " & RemoteIpEndPoint.Port.ToString)
 
+            Catch ex As ObjectDisposedException
+                Exit While
             Catch ex As Exception
                 If Not IsNothing(Receiver) Then
                     Dim ebytes As Byte() = {}

@@ -167,6 +167,8 @@ Public Class DialogExtendedStatus
                     tbCurrentFile.Enabled = True
                     tbTemplate.Enabled = True
 
+                Case TNETLoader.TLEventType.ETOperationComplete
+                    ExtLoaderComplete(False, eo.Message)
                 Case TNETLoader.TLEventType.ETMessage
                     'do nothing
                 Case TNETLoader.TLEventType.ETError

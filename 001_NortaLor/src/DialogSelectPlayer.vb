@@ -37,7 +37,7 @@ Public Class DialogSelectPlayer
         For Each p As PlayerObj In pList
             ' The list is sorted, so setting the name format makes players both display and sort
             ' by name.
-            p.ToStringFormat = PlayerObj.ToStringFormatEnum.Name
+            p.ToStringFormat = PlayerObj.FORMAT_NAME_ONLY
             clbPlayers.Items.Add(p)
         Next
 
@@ -61,7 +61,7 @@ Public Class DialogSelectPlayer
         End If
         Dim pList As List(Of PlayerObj) = GetPlayerObjList()
         Dim tnet300 As New PlayerTNET300
-        tnet300.Initialize("", My.Settings.httpServerPort)
+        tnet300.Initialize("", CInt(My.Settings.httpServerPort))
         tnet300.Download(pList)
     End Sub
 
@@ -142,7 +142,7 @@ Public Class DialogSelectPlayer
         Dim pList As List(Of PlayerObj) = GetPlayerObjList()
 
         Dim tnet300 As New PlayerTNET300
-        tnet300.Initialize("", My.Settings.httpServerPort)
+        tnet300.Initialize("", CInt(My.Settings.httpServerPort))
         tnet300.StopPlayer(pList)
     End Sub
 

@@ -338,7 +338,7 @@ Public Class DialogTNET300Configure
     ''' <summary>
     ''' Returns "?" for unknown codes, the same marker used when no reading exists.
     ''' </summary>
-    Private Function GetResolutionText(ByVal code As String) As String
+    Private Function GetResolutionText(ByVal code As Integer) As String
         For Each r As ResItem In cbResolution.Items
             If r.Value = code Then
                 Return r.Name

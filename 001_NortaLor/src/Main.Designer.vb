@@ -21,6 +21,24 @@ Partial Class Main
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip
+        Me.SearchToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.TemplateOptionsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.RemoveSixButtonToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.SixButtonToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.EraseXAPPToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.LoadXAPPToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.SoftwareUpgradeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.FirmwareUpgradeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.MaintenanceToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.MaintenanceModeToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.DeleteInfoScreenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ShowInfoScreenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ResolutionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.FormatFlashCardToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.MonitorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.PlayerStatusToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.FileManagerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.PlayListsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.FileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ExitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.PlayersToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
@@ -76,11 +94,13 @@ Partial Class Main
         '
         'PlayersToolStripMenuItem
         '
+        Me.PlayersToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PlayListsToolStripMenuItem, Me.FileManagerToolStripMenuItem, Me.PlayerStatusToolStripMenuItem, Me.MonitorToolStripMenuItem, Me.SearchToolStripMenuItem})
         Me.PlayersToolStripMenuItem.Name = "PlayersToolStripMenuItem"
         Me.PlayersToolStripMenuItem.Text = "&Players"
         '
         'ToolsToolStripMenuItem
         '
+        Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FormatFlashCardToolStripMenuItem, Me.ResolutionToolStripMenuItem, Me.ShowInfoScreenToolStripMenuItem, Me.DeleteInfoScreenToolStripMenuItem, Me.MaintenanceModeToolStripMenuItem, Me.MaintenanceToolStripMenuItem})
         Me.ToolsToolStripMenuItem.Name = "ToolsToolStripMenuItem"
         Me.ToolsToolStripMenuItem.Text = "&Tools"
         '
@@ -103,6 +123,97 @@ Partial Class Main
         '
         Me.CheckForUpdatesToolStripMenuItem.Name = "CheckForUpdatesToolStripMenuItem"
         Me.CheckForUpdatesToolStripMenuItem.Text = "Check for &updates"
+        '
+        'PlayListsToolStripMenuItem
+        '
+        Me.PlayListsToolStripMenuItem.Name = "PlayListsToolStripMenuItem"
+        Me.PlayListsToolStripMenuItem.Text = "Play &lists..."
+        '
+        'FileManagerToolStripMenuItem
+        '
+        Me.FileManagerToolStripMenuItem.Name = "FileManagerToolStripMenuItem"
+        Me.FileManagerToolStripMenuItem.Text = "&File manager..."
+        '
+        'PlayerStatusToolStripMenuItem
+        '
+        Me.PlayerStatusToolStripMenuItem.Name = "PlayerStatusToolStripMenuItem"
+        Me.PlayerStatusToolStripMenuItem.Text = "Player &status..."
+        '
+        'MonitorToolStripMenuItem
+        '
+        Me.MonitorToolStripMenuItem.Name = "MonitorToolStripMenuItem"
+        Me.MonitorToolStripMenuItem.Text = "&Monitor..."
+        '
+        'FormatFlashCardToolStripMenuItem
+        '
+        Me.FormatFlashCardToolStripMenuItem.Name = "FormatFlashCardToolStripMenuItem"
+        Me.FormatFlashCardToolStripMenuItem.Text = "&Format flash card..."
+        '
+        'ResolutionToolStripMenuItem
+        '
+        Me.ResolutionToolStripMenuItem.Name = "ResolutionToolStripMenuItem"
+        Me.ResolutionToolStripMenuItem.Text = "Display &resolution..."
+        '
+        'ShowInfoScreenToolStripMenuItem
+        '
+        Me.ShowInfoScreenToolStripMenuItem.Name = "ShowInfoScreenToolStripMenuItem"
+        Me.ShowInfoScreenToolStripMenuItem.Text = "Show &information screen"
+        '
+        'DeleteInfoScreenToolStripMenuItem
+        '
+        Me.DeleteInfoScreenToolStripMenuItem.Name = "DeleteInfoScreenToolStripMenuItem"
+        Me.DeleteInfoScreenToolStripMenuItem.Text = "&Delete information screen"
+        '
+        'MaintenanceModeToolStripMenuItem
+        '
+        Me.MaintenanceModeToolStripMenuItem.Name = "MaintenanceModeToolStripMenuItem"
+        Me.MaintenanceModeToolStripMenuItem.Text = "Maintenance m&ode..."
+        '
+        'MaintenanceToolStripMenuItem
+        '
+        Me.MaintenanceToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FirmwareUpgradeToolStripMenuItem, Me.SoftwareUpgradeToolStripMenuItem, Me.LoadXAPPToolStripMenuItem, Me.EraseXAPPToolStripMenuItem, Me.SixButtonToolStripMenuItem, Me.RemoveSixButtonToolStripMenuItem, Me.TemplateOptionsToolStripMenuItem})
+        Me.MaintenanceToolStripMenuItem.Name = "MaintenanceToolStripMenuItem"
+        Me.MaintenanceToolStripMenuItem.Text = "Mai&ntenance"
+        '
+        'FirmwareUpgradeToolStripMenuItem
+        '
+        Me.FirmwareUpgradeToolStripMenuItem.Name = "FirmwareUpgradeToolStripMenuItem"
+        Me.FirmwareUpgradeToolStripMenuItem.Text = "&Firmware upgrade..."
+        '
+        'SoftwareUpgradeToolStripMenuItem
+        '
+        Me.SoftwareUpgradeToolStripMenuItem.Name = "SoftwareUpgradeToolStripMenuItem"
+        Me.SoftwareUpgradeToolStripMenuItem.Text = "&Software upgrade..."
+        '
+        'LoadXAPPToolStripMenuItem
+        '
+        Me.LoadXAPPToolStripMenuItem.Name = "LoadXAPPToolStripMenuItem"
+        Me.LoadXAPPToolStripMenuItem.Text = "&Load XAPP..."
+        '
+        'EraseXAPPToolStripMenuItem
+        '
+        Me.EraseXAPPToolStripMenuItem.Name = "EraseXAPPToolStripMenuItem"
+        Me.EraseXAPPToolStripMenuItem.Text = "&Erase XAPP..."
+        '
+        'SixButtonToolStripMenuItem
+        '
+        Me.SixButtonToolStripMenuItem.Name = "SixButtonToolStripMenuItem"
+        Me.SixButtonToolStripMenuItem.Text = "&6-button configuration..."
+        '
+        'RemoveSixButtonToolStripMenuItem
+        '
+        Me.RemoveSixButtonToolStripMenuItem.Name = "RemoveSixButtonToolStripMenuItem"
+        Me.RemoveSixButtonToolStripMenuItem.Text = "&Remove 6-button configuration"
+        '
+        'TemplateOptionsToolStripMenuItem
+        '
+        Me.TemplateOptionsToolStripMenuItem.Name = "TemplateOptionsToolStripMenuItem"
+        Me.TemplateOptionsToolStripMenuItem.Text = "&Template options..."
+        '
+        'SearchToolStripMenuItem
+        '
+        Me.SearchToolStripMenuItem.Name = "SearchToolStripMenuItem"
+        Me.SearchToolStripMenuItem.Text = "S&earch for players..."
         '
         'PanelLeft
         '
@@ -309,5 +420,23 @@ Partial Class Main
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents tbServerPort As System.Windows.Forms.TextBox
     Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+    Friend WithEvents SearchToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TemplateOptionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RemoveSixButtonToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SixButtonToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EraseXAPPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoadXAPPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SoftwareUpgradeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FirmwareUpgradeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MaintenanceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MaintenanceModeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteInfoScreenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowInfoScreenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResolutionToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FormatFlashCardToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MonitorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PlayerStatusToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FileManagerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PlayListsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
 
 End Class

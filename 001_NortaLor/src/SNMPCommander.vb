@@ -152,7 +152,14 @@ Namespace Global.SNMPLib
             Dim deadline As DateTime = DateTime.Now.AddMilliseconds(TIMEOUT_MS + 1000)
             Do
                 Dim left As Integer = CInt(Math.Max(0, (deadline - DateTime.Now).TotalMilliseconds))
-                If Not mReplyEvent.WaitOne(left) OrElse mReply.Length = 0 Then
+                Dim got As Boolean
+                Try
+                    got = mReplyEvent.WaitOne(left)
+                Catch ex As System.Threading.ThreadInterruptedException
+                    ' TNETLoader wakes its worker when a download ends; that is not for this wait.
+                    Continue Do
+                End Try
+                If Not got OrElse mReply.Length = 0 Then
                     If Not IsNothing(session.LastError) AndAlso session.LastError.StartsWith("Send") Then
                         SNMPResult = session.LastError
                     Else

@@ -247,16 +247,16 @@ Public Class TNETLoader
             'first part 
             If saItems1.Length >= 1 Then
                 saItems2 = saItems1(0).Split(New Char() {","})
-                ' Five comma fields fill PlayListFileName, PlayListName, State, ItemName and
-                ' StateCode in that order. Three fields fill State, ItemName and StateCode, with
+                ' Five comma fields fill PlayListFileName, PlayListName, ItemName, State and
+                ' StateCode in that order. Three fields fill ItemName, State and StateCode, with
                 ' empty playlist names. Any other count leaves the item invalid, and a comma
                 ' inside a name changes the count.
                 If (saItems2.Length = 5) Then
                     cid1.Valid = True
                     cid1.PlayListFileName = saItems2(0)
                     cid1.PlayListName = saItems2(1)
-                    cid1.State = saItems2(2)
-                    cid1.ItemName = saItems2(3)
+                    cid1.ItemName = saItems2(2)
+                    cid1.State = saItems2(3)
                     ' CInt throws if the last field is not a number; nothing in this method
                     ' catches it.
                     cid1.StateCode = CInt(saItems2(4))
@@ -265,8 +265,8 @@ Public Class TNETLoader
                     cid1.Valid = True
                     cid1.PlayListFileName = ""
                     cid1.PlayListName = ""
-                    cid1.State = saItems2(0)
-                    cid1.ItemName = saItems2(1)
+                    cid1.ItemName = saItems2(0)
+                    cid1.State = saItems2(1)
                     cid1.StateCode = CInt(saItems2(2))
                 End If
             End If
@@ -277,16 +277,16 @@ Public Class TNETLoader
                     cid2.Valid = True
                     cid2.PlayListFileName = saItems2(0)
                     cid2.PlayListName = saItems2(1)
-                    cid2.State = saItems2(2)
-                    cid2.ItemName = saItems2(3)
+                    cid2.ItemName = saItems2(2)
+                    cid2.State = saItems2(3)
                     cid2.StateCode = CInt(saItems2(4))
 
                 ElseIf (saItems2.Length = 3) Then
                     cid2.Valid = True
                     cid2.PlayListFileName = ""
                     cid2.PlayListName = ""
-                    cid2.State = saItems2(0)
-                    cid2.ItemName = saItems2(1)
+                    cid2.ItemName = saItems2(0)
+                    cid2.State = saItems2(1)
                     cid2.StateCode = CInt(saItems2(2))
                 End If
             End If
@@ -1023,6 +1023,7 @@ CHECK_CANCEL:
             sCmp = SNMPCommander.Instance()
             If Not sCmp.SNMPSet("enterprises.technovare.tnet300.media.fileTypeIndex.0", player.IPAddress, "public", "0", SNMPCommander.Type.IntegerValue) Then
                 Me.RaiseTLEvent(TLEventType.ETError, player, "ERROR: Failed to set fileTypeIndex", Nothing)
+                Me.RaiseTLEvent(TLEventType.ETOperationComplete, player, "Delete files failed", New CompleteStatus(1, False))
                 Exit Sub
             End If
 
@@ -1237,8 +1238,8 @@ CHECK_CANCEL:
                             IStatus.VideoPlaying = True
                             IStatus.VideoFile = cidB.ItemName
                         ElseIf Me.CodeToString(cidA.StateCode) = "PlayingVideoFile" Then
-                            IStatus.BrowserPlaying = True
-                            IStatus.BrowserURL = cidA.ItemName
+                            IStatus.VideoPlaying = True
+                            IStatus.VideoFile = cidA.ItemName
                         End If
 
 
@@ -2450,6 +2451,7 @@ CHECK_CANCEL:
         Next
 
 
+        Dim nnntries As Integer = 3
         Do
 
             For Each p As PlayerObj In Bl
@@ -2463,8 +2465,6 @@ CHECK_CANCEL:
                     System.Threading.Thread.Sleep(10000 - ((Bl.Count - 1) * 1000))
 
                 End If
-
-                Dim nnntries As Integer = 3
 
                 If sCmp.SNMPGet("enterprises.technovare.tnet300.media.transferControl.0", p.IPAddress, "public") Then
 
@@ -2627,6 +2627,7 @@ CHECK_CANCEL:
                         Case 240 'done burning. 
                             Me.RaiseTLEvent(TLEventType.ETMessage, p, "Firmware successful", Nothing)
                             bDone = True
+                            success = True
                         Case 241
                             nNumberofTries = 6
                         Case 242 '1st Attempt
@@ -2691,7 +2692,7 @@ CHECK_CANCEL:
 
         Dim c As Integer = 0
 
-        Dim infoImageFilePath As String = System.Windows.Forms.Application.UserAppDataPath & "\" & "info.jpg"
+        Dim infoImageFilePath As String = System.IO.Path.Combine(System.Windows.Forms.Application.UserAppDataPath, "info.jpg")
         Dim fi As New System.IO.FileInfo(infoImageFilePath)
         hs.Add(fi.Name, fi.FullName, False)
         Dim sCmp As SNMPCommander = SNMPCommander.Instance()
@@ -2890,7 +2891,7 @@ CHECK_CANCEL:
 
         Dim c As Integer = 0
 
-        Dim infoImageFilePath As String = System.Windows.Forms.Application.UserAppDataPath & "\" & "info.jpg"
+        Dim infoImageFilePath As String = System.IO.Path.Combine(System.Windows.Forms.Application.UserAppDataPath, "info.jpg")
         Dim fi As New System.IO.FileInfo(infoImageFilePath)
         hs.Add(fi.Name, fi.FullName, False)
         Dim sCmp As SNMPCommander = SNMPCommander.Instance()
@@ -2960,12 +2961,14 @@ CHECK_CANCEL:
             Me.RaiseTLEvent(TLEventType.ETMessage, player, "Disabling 6-button interface for player " & player.PlayerName & "(" & player.IPAddress & ")", Nothing)
             If Not sc.SNMPSet("enterprises.technovare.tnet300.media.fileTypeIndex.0", player.IPAddress, "public", "4", SNMPCommander.Type.IntegerValue) Then
                 Me.RaiseTLEvent(TLEventType.ETError, player, "ERROR: Failed to set fileTypeIndex", Nothing)
+                rvalue = 1
                 Me.RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "Disable 6 button interface failed!", New CompleteStatus(rvalue, False))
                 Exit Sub
             End If
 
             If Not sc.SNMPSet("enterprises.technovare.tnet300.media.deleteMediaFile.0", player.IPAddress, "public", "xappcfg.txt", SNMPCommander.Type.StringValue) Then
                 Me.RaiseTLEvent(TLEventType.ETError, player, "ERROR: Failed to set deleteBrowserFile" & vbCrLf, Nothing)
+                rvalue = 1
                 Me.RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "Disable 6 button interface failed!", New CompleteStatus(rvalue, False))
                 Exit Sub
             End If

@@ -3,20 +3,26 @@
 ''' </summary>
 <Collection("Forms")>
 Public Class MainTests
+    Public Sub New()
+        NewLoader()
+    End Sub
+
     <Fact>
     Public Sub PlayersAreStoredInIpDataAndComeBackAfterARestart()
         Global.NortaLor.My.Settings.ipData = ""
         Dim f As New Main()
         f.Show()
         f.tbName.Text = "Lobby"
-        f.tbIP.Text = "10.0.0.5"
+        f.tbIP.Text = "127.0.0.5"
         f.btnAdd.PerformClick()
         f.Close()
+        ' Closing the main window stops the shared loader for good; the next window gets a new one.
+        NewLoader()
 
         Dim g As New Main()
         g.Show()
         Assert.Equal(1, g.TreeView1.Nodes.Count)
-        Assert.Equal("10.0.0.5", CType(g.TreeView1.Nodes(0).Tag, PlayerObj).IPAddress)
+        Assert.Equal("127.0.0.5", CType(g.TreeView1.Nodes(0).Tag, PlayerObj).IPAddress)
         Assert.Equal("Lobby", CType(g.TreeView1.Nodes(0).Tag, PlayerObj).PlayerName)
         g.Close()
         Global.NortaLor.My.Settings.ipData = ""

@@ -3,6 +3,10 @@
 ''' </summary>
 <Collection("Forms")>
 Public Class RegistrationTests
+    Public Sub New()
+        NewLoader()
+    End Sub
+
 
     ''' <summary>
     ''' Runs act while a timer answers, from whatever message loop runs, each form that opens:

@@ -167,8 +167,6 @@ Public Class DialogExtendedStatus
                     tbCurrentFile.Enabled = True
                     tbTemplate.Enabled = True
 
-                Case TNETLoader.TLEventType.ETOperationComplete
-                    ExtLoaderComplete(False, eo.Message)
                 Case TNETLoader.TLEventType.ETMessage
                     'do nothing
                 Case TNETLoader.TLEventType.ETError
@@ -321,7 +319,11 @@ Public Class DialogExtendedStatus
         Loader.Cancel()
     End Sub
     Private Sub ExtStatusTlEvent(ByVal eo As TNETLoader.TLEventObj)
-        SetAutoModeMessage(eo)
+        If eo.EventType = TNETLoader.TLEventType.ETOperationComplete Then
+            ExtLoaderComplete(CType(eo.EventTypeData, TNETLoader.CompleteStatus).errorCount <> 0, eo.Message)
+        Else
+            SetAutoModeMessage(eo)
+        End If
     End Sub
 
     Private Sub btnClearAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearAll.Click

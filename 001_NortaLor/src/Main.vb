@@ -15,9 +15,9 @@ Public Class Main
     Private progressDlg As DialogProgress
 
     Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Mono saves a setting that was never read as empty, so each is read once before any save.
+        ' Mono saves a setting that was never set as empty, so each is set to its own value.
         For Each sp As System.Configuration.SettingsProperty In My.Settings.Properties
-            Dim value As Object = My.Settings(sp.Name)
+            My.Settings(sp.Name) = My.Settings(sp.Name)
         Next
         Me.Size = My.Settings.MySize
         Me.Location = My.Settings.MyLoc

@@ -121,7 +121,7 @@ Public Class LoaderTests
     End Sub
 
     <Fact>
-    Public Sub XappLoadsWithThePlayersPasscodeOnly()
+    Public Sub XappLoadsWithThePlayersPasscodeOnlyAndIsErased()
         Dim lx As New TNETLoader.loadXAPP
         lx.player = Player(1)
         lx.serverPort = 7898
@@ -131,6 +131,12 @@ Public Class LoaderTests
         lx.xapp_passcode = If(Environment.GetEnvironmentVariable("TNET_PASSCODE"), "4711")
         Assert.Equal(0, Errors(Run("LOAD_XAPP", lx)))
         Assert.Equal("xapp", File.ReadAllText("/tmp/tnet300-lab/p1/xapp/app.xapp"))
+
+        Dim ex As New TNETLoader.eraseXAPP
+        ex.player = lx.player
+        ex.xapp_passcode = lx.xapp_passcode
+        Assert.Equal(0, Errors(Run("ERASE_XAPP", ex)))
+        Assert.False(File.Exists("/tmp/tnet300-lab/p1/xapp/app.xapp"))
     End Sub
 
     <Fact>

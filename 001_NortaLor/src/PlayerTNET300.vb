@@ -22,8 +22,8 @@ Public Class PlayerTNET300
         data.serverFilePath = m_serverFilePath
         data.serverPort = m_serverPort
         data.serverCopyFiles = False
-        data.bAutoDetectServerIP = My.Settings.AutoDetect
-        data.serverIP = If(My.Settings.AutoDetect, "", My.Settings.HTTPServerIP)
+        data.bAutoDetectServerIP = Main.IsAutoIP()
+        data.serverIP = If(data.bAutoDetectServerIP, "", Main.UserIP())
         Return TNETLoader.Instance().PerformAction("DOWNLOAD", data)
     End Function
 

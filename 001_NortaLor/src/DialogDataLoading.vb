@@ -66,9 +66,14 @@ Public Class DialogDataLoading
 
     Private Sub WorkerThread(ByVal tp As ThreadParms)
         ' The result is stored before TSClose, so CallBackResult is set once the dialog has
-        ' closed.
-        mCallBackResult = tp.dlg.mCb(tp.dlg, tp.ud)
-        tp.dlg.TSClose()
+        ' closed. A callback that throws leaves its exception as the result.
+        Try
+            mCallBackResult = tp.dlg.mCb(tp.dlg, tp.ud)
+        Catch ex As Exception
+            mCallBackResult = ex
+        Finally
+            tp.dlg.TSClose()
+        End Try
     End Sub
 
 End Class

@@ -15,7 +15,7 @@ Imports Tulip
 Public Class DialogFormatFlashCard
 
 
-    Private m_SelectedPlayerIP As String
+    Private m_SelectedPlayerIP As String = ""
 
     Private Loader As TNETLoader
 

@@ -45,9 +45,11 @@ Public Class DialogSelectPlayer
         If Not String.IsNullOrEmpty(m_SelectedPlayerIP) Then
             'Code added here to select items specified on the dialog
             For Each chx As PlayerObj In clbPlayers.Items
-                ' Players are matched by IP address, and only the first match is selected.
+                ' Players are matched by IP address, and only the first match is selected and
+                ' checked.
                 If chx.IPAddress = m_SelectedPlayerIP Then
                     clbPlayers.SelectedItem = chx
+                    clbPlayers.SetItemChecked(clbPlayers.SelectedIndex, True)
                     Exit For
                 End If
             Next
@@ -55,7 +57,7 @@ Public Class DialogSelectPlayer
     End Sub
 
     Private Sub btnLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoad.Click
-        If clbPlayers.SelectedItems.Count = 0 Then
+        If clbPlayers.CheckedItems.Count = 0 Then
             NoPlayerSelectedBox()
             Exit Sub
         End If
@@ -108,7 +110,7 @@ Public Class DialogSelectPlayer
 
     Private Sub btnConfigure_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        If clbPlayers.SelectedItems.Count = 0 Then
+        If clbPlayers.CheckedItems.Count = 0 Then
             NoPlayerSelectedBox()
             Exit Sub
         End If
@@ -134,7 +136,7 @@ Public Class DialogSelectPlayer
     End Function
 
     Private Sub btnStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStop.Click
-        If clbPlayers.SelectedItems.Count = 0 Then
+        If clbPlayers.CheckedItems.Count = 0 Then
             NoPlayerSelectedBox()
             Exit Sub
         End If

@@ -80,7 +80,7 @@ Public Class DialogTNET300Configure
         End Function
     End Class
 
-    Private m_SelectedPlayerIP As String
+    Private m_SelectedPlayerIP As String = ""
     Private m_players As List(Of PlayerObj)
 
     Private bResolutionsInitialized As Boolean = False
@@ -123,8 +123,8 @@ Public Class DialogTNET300Configure
                 cbPlayer.SelectedIndex = 0
             End If
 
-            ' Needs PresetSinglePlayer to have set a non-null IP. The first player with that IP
-            ' wins; with no match, the first entry stays selected.
+            ' The first player with the IP of PresetSinglePlayer wins; with no match, or no IP,
+            ' the first entry stays selected.
             If m_SelectedPlayerIP.Length Then
                 For Each pi As PlayerItem In cbPlayer.Items
                     If pi.PlayerObject.IPAddress = m_SelectedPlayerIP Then
@@ -308,9 +308,10 @@ Public Class DialogTNET300Configure
         Dim rd As New TNETLoader.ResolutionData
         rd.NewResolution = r.Value
 
-        ' The action takes a list of players; here it holds only the selected one.
+        ' The action takes a list of players: the preset ones in multi mode, else only the
+        ' selected one.
         Dim pl As New List(Of PlayerObj)
-        pl.Add(p.PlayerObject)
+        If m_bMultiMode Then pl.AddRange(m_players) Else pl.Add(p.PlayerObject)
         rd.players = pl
 
         dl.PerformAction("SET_RESOLUTION", rd)
@@ -431,8 +432,9 @@ Public Class DialogTNET300Configure
         Else
             txtCurrentRes.Text = GetResolutionText(res)
 
+            ' Multi mode has no selected player to cache it for.
             Dim p = CType(cbPlayer.SelectedItem, PlayerItem)
-            p.CurrentRes = txtCurrentRes.Text
+            If p IsNot Nothing Then p.CurrentRes = txtCurrentRes.Text
         End If
 
     End Sub

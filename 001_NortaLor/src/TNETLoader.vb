@@ -1014,6 +1014,7 @@ CHECK_CANCEL:
         Dim sStatus As String
         Dim sfl As SmartFileList 'file list to delete
         Dim sfi As SmartFileItem 'file to delete
+        Dim nErrors As Integer = 0
 
         For Each player In PL
             Me.RaiseTLEvent(TLEventType.ETMessage, player, "Deleting Files", Nothing)
@@ -1023,8 +1024,8 @@ CHECK_CANCEL:
             sCmp = SNMPCommander.Instance()
             If Not sCmp.SNMPSet("enterprises.technovare.tnet300.media.fileTypeIndex.0", player.IPAddress, "public", "0", SNMPCommander.Type.IntegerValue) Then
                 Me.RaiseTLEvent(TLEventType.ETError, player, "ERROR: Failed to set fileTypeIndex", Nothing)
-                Me.RaiseTLEvent(TLEventType.ETOperationComplete, player, "Delete files failed", New CompleteStatus(1, False))
-                Exit Sub
+                nErrors += 1
+                Continue For
             End If
 
             If Me.IsCanceled() Then
@@ -1038,6 +1039,7 @@ CHECK_CANCEL:
 
                     If Not sCmp.SNMPSet("enterprises.technovare.tnet300.media.deleteMediaFile.0", player.IPAddress, "public", sname, SNMPCommander.Type.StringValue) Then
                         Me.RaiseTLEvent(TLEventType.ETError, player, "deleteMediaFile failed for " & sfi.Name, Nothing)
+                        nErrors += 1
                         Continue For
                     Else
                         Me.RaiseTLEvent(TLEventType.ETMessage, player, "deleting " & sfi.Name & "... ", Nothing)
@@ -1070,6 +1072,7 @@ CHECK_CANCEL:
                         Loop While bFileDeleted And nTries
                         If nTries = 0 Then
                             Me.RaiseTLEvent(TLEventType.ETError, player, "UNABLE TO DELETE" & sfi.Name & vbCrLf, Nothing)
+                            nErrors += 1
                         Else
                             Me.RaiseTLEvent(TLEventType.ETMessage, player, "deleted " & sfi.Name & vbCrLf, Nothing)
                         End If
@@ -1082,7 +1085,7 @@ CHECK_CANCEL:
             Me.GetExistingFilesTLEvent(player)
         Next
 
-        Me.RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "Completed delete files" & vbCrLf, New CompleteStatus(0, False))
+        Me.RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "Completed delete files" & vbCrLf, New CompleteStatus(nErrors, False))
 
     End Sub
 
@@ -1580,11 +1583,10 @@ CHECK_CANCEL:
 
         Do
 
-            ' WakeUp interrupts this thread when the HTTP server reports a finished download.
-            ' Swallowing the interrupt here cuts the 5-second wait short instead of ending the
-            ' command.
+            ' WakeUp signals m_wakeUp when the HTTP server reports a finished download, which
+            ' cuts the 5-second wait short.
             Try
-                System.Threading.Thread.Sleep(5000)
+                Me.m_wakeUp.WaitOne(5000)
             Catch ex As System.Threading.ThreadInterruptedException
 
             Catch ex As Exception
@@ -1657,7 +1659,8 @@ CHECK_CANCEL:
             Else
                 nnntries -= 1
                 If nnntries = 0 Then 'one comm error after transfer is done we don't want to spin 
-                    Me.RaiseTLEvent(TLEventType.ETMessage, p, "Download Status: SNMP Communication error", Nothing)
+                    errmsg = "Download Status: SNMP Communication error"
+                    Me.RaiseTLEvent(TLEventType.ETMessage, p, errmsg, Nothing)
                     bDone = True
                 End If
             End If
@@ -2047,7 +2050,8 @@ CHECK_CANCEL:
     Public Delegate Sub SNMPResultEventHandler(ByVal SNMPError As Boolean, ByVal SNMPResult As String)
     ''' <summary>
     ''' Queued without PreChecks and without starting the worker, so it runs only once PerformAction
-    ''' has started the thread. The handler is added now and removed after its command runs.
+    ''' has started the thread. The handler is added when its command runs and removed after it, so
+    ''' each caller gets only the result of its own request.
     ''' </summary>
     Public Sub SNMPGetCommand(ByVal IPAddress As String, ByVal Port As Integer, ByVal snmpOID As String, ByVal Handler As SNMPResultEventHandler)
         Dim p As New SNMPCommandParms
@@ -2055,7 +2059,6 @@ CHECK_CANCEL:
         p.Port = Port
         p.OIDstr = snmpOID
         p.callerHandler = Handler
-        AddHandler Me.SNMPResultEvent, Handler
         Me.PushCommand("GET_SNMP_COMMAND", p)
     End Sub
     Public Sub SNMPSetCommand(ByVal IPAddress As String, ByVal Port As Integer, ByVal snmpOID As String, ByVal value As String, ByVal Handler As SNMPResultEventHandler)
@@ -2067,7 +2070,6 @@ CHECK_CANCEL:
         p.callerHandler = Handler
         p.SetValue = value
         p.snmptype = SNMPCommander.Type.StringValue
-        AddHandler Me.SNMPResultEvent, Handler
         Me.PushCommand("SET_SNMP_COMMAND", p)
     End Sub
     Public Sub SNMPSetCommand(ByVal IPAddress As String, ByVal Port As Integer, ByVal snmpOID As String, ByVal value As Integer, ByVal Handler As SNMPResultEventHandler)
@@ -2079,7 +2081,6 @@ CHECK_CANCEL:
         ' The integer is stored as text in SetValue and sent with IntegerValue type.
         p.SetValue = value
         p.snmptype = SNMPCommander.Type.IntegerValue
-        AddHandler Me.SNMPResultEvent, Handler
         Me.PushCommand("SET_SNMP_COMMAND", p)
     End Sub
     Private Sub RunSNMPGetCommand(ByVal parms As SNMPCommandParms)
@@ -2087,6 +2088,7 @@ CHECK_CANCEL:
         Dim sCmp As SNMPCommander
         sCmp = SNMPCommander.Instance()
 
+        AddHandler Me.SNMPResultEvent, parms.callerHandler
         If Not sCmp.SNMPGet(parms.OIDstr, parms.IPAddress, "public") Then
             RaiseEvent SNMPResultEvent(True, sCmp.SNMPResult)
         Else
@@ -2100,6 +2102,7 @@ CHECK_CANCEL:
         Dim sCmp As SNMPCommander
         sCmp = SNMPCommander.Instance()
 
+        AddHandler Me.SNMPResultEvent, parms.callerHandler
         If Not sCmp.SNMPSet(parms.OIDstr, parms.IPAddress, "public", parms.SetValue, parms.snmptype) Then
             RaiseEvent SNMPResultEvent(True, sCmp.SNMPResult)
         Else
@@ -2206,11 +2209,17 @@ CHECK_CANCEL:
 #Region "FORMATMEDIA"
 
     ''' <summary>
-    ''' Interrupts whatever wait the worker is in. WaitTransfer, WaitFirmwareBurning and
-    ''' WaitTransferXAPP catch the interrupt around their sleeps.
+    ''' Signaled by WakeUp; WaitTransfer, WaitFirmwareBurning and WaitTransferXAPP wait on it
+    ''' between their polls.
+    ''' </summary>
+    Private m_wakeUp As New AutoResetEvent(False)
+
+    ''' <summary>
+    ''' Cuts short the 5-second wait between the polls of a transfer wait. Given while no such wait
+    ''' runs, it shortens the next one; no other wait or call of the worker is broken off.
     ''' </summary>
     Private Sub WakeUp()
-        Me.m_threadBGLoader.Interrupt()
+        Me.m_wakeUp.Set()
     End Sub
 
     ''' <summary>
@@ -2451,6 +2460,7 @@ CHECK_CANCEL:
         Next
 
 
+        ' Three failed reads in a row, with no good read between them, fail the player polled.
         Dim nnntries As Integer = 3
         Do
 
@@ -2467,6 +2477,7 @@ CHECK_CANCEL:
                 End If
 
                 If sCmp.SNMPGet("enterprises.technovare.tnet300.media.transferControl.0", p.IPAddress, "public") Then
+                    nnntries = 3
 
                     If Not Char.IsDigit(sCmp.SNMPResult) Then
                         'this is just an issue of reading the result
@@ -2574,7 +2585,7 @@ CHECK_CANCEL:
         Do
 
             Try
-                System.Threading.Thread.Sleep(5000)
+                Me.m_wakeUp.WaitOne(5000)
             Catch ex As System.Threading.ThreadInterruptedException
 
             Catch ex As Exception
@@ -2779,6 +2790,7 @@ CHECK_CANCEL:
             ' Saved before the player is asked to fetch it, so each player receives its own
             ' details.
             imb.Save(infoImageFilePath, System.Drawing.Imaging.ImageFormat.Jpeg)
+            imb.Dispose()
 
 
             Me.StartHttpServer(hs, info.serverPort)
@@ -2861,16 +2873,21 @@ CHECK_CANCEL:
         Dim objGraphics As Graphics = Graphics.FromImage(b)
         w = CInt(objGraphics.MeasureString(sImageText, objFont).Width)
         h = CInt(objGraphics.MeasureString(sImageText, objFont).Height)
-        ' now make the image be the right size 
+        objGraphics.Dispose()
+        ' now make the image be the right size, and release the 1×1 one
+        Dim b1 As Bitmap = b
         b = New Bitmap(b, 800, 600)
+        b1.Dispose()
 
         objGraphics = Graphics.FromImage(b)
         objGraphics.Clear(System.Drawing.Color.Black)
         objGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias
         objGraphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
 
-        objGraphics.DrawString(sImageText, objFont, New System.Drawing.SolidBrush(Color.White), 0, 0)
+        objGraphics.DrawString(sImageText, objFont, System.Drawing.Brushes.White, 0, 0)
         objGraphics.Flush()
+        objGraphics.Dispose()
+        objFont.Dispose()
         Return b
 
 
@@ -3181,7 +3198,7 @@ CHECK_CANCEL:
         Do
 
             Try
-                System.Threading.Thread.Sleep(5000)
+                Me.m_wakeUp.WaitOne(5000)
             Catch ex As System.Threading.ThreadInterruptedException
 
             Catch ex As Exception

@@ -47,6 +47,8 @@ Public Class UDPSession
             bUseTimer = True
             ' Elapsed runs on a thread-pool thread, so Receiver can be called from there as well
             ' as from the receive thread.
+            ' Removed first, so a session started again keeps one handler.
+            RemoveHandler UdpTimer.Elapsed, AddressOf UdpTimeout
             AddHandler UdpTimer.Elapsed, AddressOf UdpTimeout
         Else
             bUseTimer = False

@@ -38,14 +38,14 @@ Public Class Utilities
     End Function
 
     ''' <summary>
-    ''' Bytes below decimal 20 or above 127 print as "XXh "; the rest print as their character with
+    ''' Bytes below decimal 32 or above 126 print as "XXh "; the rest print as their character with
     ''' no separator, so {72, 10, 105} gives "H0Ah i".
     ''' </summary>
     Shared Function ByteArrayToMixedHexAscii(ByVal byteArray As Byte()) As String
         Dim hexString = New StringBuilder()
 
         For i As Integer = 0 To byteArray.Length - 1
-            If (byteArray(i) < 20 Or byteArray(i) > 127) Then
+            If (byteArray(i) < 32 Or byteArray(i) > 126) Then
                 hexString.Append(byteArray(i).ToString("X2") + "h ")
             Else
                 hexString.Append(Chr(byteArray(i)))
@@ -132,10 +132,10 @@ Public Class Utilities
 
     Public Shared Function ValidateIPAddress(ByVal str As String) As Boolean
 
-        Dim ipRegex As String = "\b(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\." & _
+        Dim ipRegex As String = "^\s*(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\." & _
                                 "(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\." & _
                                 "(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\." & _
-                                "(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\b"
+                                "(25[0-5]|2[0-4][0-9]|[01]?[0-9][0-9]?)\s*$"
         ' https://stackoverflow.com/questions/11095065/split-comma-separated-string-to-get-valid-ip-addresses
         Dim m As Match = Regex.Match(str, ipRegex)
         If Not m.Success Then
@@ -146,12 +146,12 @@ Public Class Utilities
     End Function
 
     Public Shared Function ValidatePort(ByVal portstr As String) As Boolean
-        ' Only the first character is tested as a digit. The whole string is then converted, so
-        ' non-numeric text after a leading digit throws instead of returning False.
+        ' Only the first character is tested as a digit. Text that is not a whole Integer after a
+        ' leading digit returns False.
         If Char.IsDigit(portstr) Then
             Dim p As Integer
 
-            p = portstr
+            If Not Integer.TryParse(portstr, p) Then Return False
 
             If p > 65535 Or p < 1 Then
                 Return False

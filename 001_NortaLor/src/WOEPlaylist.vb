@@ -42,21 +42,24 @@ Public Class WOEPlaylist
 
         'given 2 keys of integers return 1 if y is less than x, 0 if equal, else -1
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
-            ' A String passed where a Char is expected yields its first character, so only the
-            ' first character is checked. The whole key is then converted, so "2" sorts before
-            ' "10".
-            If Char.IsDigit(x) And Char.IsDigit(y) Then
-                If Convert.ToInt32(x) > Convert.ToInt32(y) Then
+            ' Whole-number keys compare as numbers, so "2" sorts before "10".
+            Dim nx, ny As Integer
+            Dim bx As Boolean = Integer.TryParse(x, nx)
+            Dim by As Boolean = Integer.TryParse(y, ny)
+            If bx And by Then
+                If nx > ny Then
                     Return 1
-                ElseIf Convert.ToInt32(x) = Convert.ToInt32(y) Then
+                ElseIf nx = ny Then
                     Return 0
                 Else
                     Return -1
                 End If
+            ElseIf bx <> by Then
+                ' A whole number sorts before any other key.
+                Return If(bx, -1, 1)
             Else
-                ' A key that does not start with a digit never compares equal, so a duplicate of
-                ' it is never detected.
-                Return (1)
+                ' Other keys compare as text, so a duplicate of one is detected too.
+                Return String.CompareOrdinal(x, y)
             End If
         End Function
 
@@ -74,8 +77,9 @@ Public Class WOEPlaylist
         Dim sortlist As New SortedList(alist)
         Dim currentkey As String = New String("")
 
+        Dim textReader As XmlTextReader = Nothing
         Try
-            Dim textReader As XmlTextReader = New XmlTextReader(file)
+            textReader = New XmlTextReader(file)
             textReader.XmlResolver = Nothing
             Dim bBreak As Boolean = False
             Dim nNumberOfElements As Integer = 0
@@ -194,6 +198,7 @@ Public Class WOEPlaylist
             Console.WriteLine("XML File Error: " & ex.Message)
             mLastError = "XML File Error: " & ex.Message
             retval = False
+            If textReader IsNot Nothing Then textReader.Close()
         End Try
 
         Return (retval)

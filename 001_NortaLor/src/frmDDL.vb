@@ -66,8 +66,9 @@ Public Class frmDDL
     End Sub
 
     Private Sub lstFiles_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstFiles.DragEnter
-        ' Without an effect other than None the drop is refused and DragDrop never fires.
-        e.Effect = DragDropEffects.Copy
+        ' Without an effect other than None the drop is refused and DragDrop never fires; only
+        ' files are taken.
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
     End Sub
 
     Private Sub frmDDL_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -455,8 +456,9 @@ Public Class frmDDL
         Dim objReader As StreamReader
         Try
             objReader = New StreamReader(FullPath)
-            strContents = objReader.ReadToEnd()
-            objReader.Close()
+            Using objReader
+                strContents = objReader.ReadToEnd()
+            End Using
             Return strContents
         Catch Ex As Exception
             ErrInfo = Ex.Message
@@ -472,8 +474,9 @@ Public Class frmDDL
         Try
             ' StreamWriter overwrites an existing file.
             objReader = New StreamWriter(FullPath)
-            objReader.Write(strData)
-            objReader.Close()
+            Using objReader
+                objReader.Write(strData)
+            End Using
             ' Set only after both the write and the close succeed.
             bAns = True
         Catch Ex As Exception

@@ -17,6 +17,30 @@ Public Module Lab
         Return New PlayerObj("player " & i, PlayerIP(i), If(plo, New PlayListObj()))
     End Function
 
+    ''' <summary>
+    ''' The lab's plain host (lab.sh start --plain) as a player: it answers no SNMP.
+    ''' </summary>
+    Public Function SilentPlayer() As PlayerObj
+        Return New PlayerObj("plain host", "10.77.0.50")
+    End Function
+
+    ''' <summary>
+    ''' Stops player i's snmpd, so that the player answers no SNMP, or lets it go on.
+    ''' </summary>
+    Public Sub PauseSNMP(ByVal i As Integer, ByVal paused As Boolean)
+        Dim pid As String = System.IO.File.ReadAllText("/tmp/tnet300-lab/p" & i & "/snmpd.pid").Trim()
+        Diagnostics.Process.Start("kill", If(paused, "-STOP ", "-CONT ") & pid).WaitForExit()
+    End Sub
+
+    ''' <summary>Pumps messages until until() or the seconds have passed.</summary>
+    Public Sub Pump(ByVal until As Func(Of Boolean), Optional ByVal seconds As Integer = 10)
+        Dim stopAt As Date = Now.AddSeconds(seconds)
+        Do Until until() OrElse Now > stopAt
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
     Public Function Loader() As TNETLoader
         Return TNETLoader.Instance()
     End Function
@@ -47,7 +71,14 @@ Public Module Lab
         Do While Loader().IsBusy()
             Threading.Thread.Sleep(100)
         Loop
-        ' Several actions end by rebooting the player: wait until the players answer again.
+        WaitForPlayers()
+        Return events
+    End Function
+
+    ''' <summary>
+    ''' Several actions end by rebooting the player: waits until the players answer again.
+    ''' </summary>
+    Public Sub WaitForPlayers()
         Threading.Thread.Sleep(1000)
         For Each ip As String In System.IO.File.ReadAllLines("/tmp/tnet300-lab/players")
             Dim tries As Integer = 40
@@ -55,8 +86,7 @@ Public Module Lab
                 tries -= 1
             Loop
         Next
-        Return events
-    End Function
+    End Sub
 
     Public Function Errors(ByVal events As List(Of TNETLoader.TLEventObj)) As Integer
         Return CType(events.Last().EventTypeData, TNETLoader.CompleteStatus).errorCount

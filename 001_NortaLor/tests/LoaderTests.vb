@@ -52,6 +52,76 @@ Public Class LoaderTests
         sd.players = OnePlayer(p)
         Assert.Equal(0, Errors(Run("STOP", sd)))
         Assert.Equal(TNETLoader.TLPlayerState.PSVideoOff, IdleStatus(p).PlayerState)
+
+        ' A video on the first item (layer 0) is a video too.
+        Dim sc As SNMPLib.SNMPCommander = SNMPLib.SNMPCommander.Instance()
+        Assert.True(sc.SNMPSet("enterprises.technovare.tnet300.player.activeLayer.0", p.IPAddress, "public", 0, SNMPLib.SNMPCommander.Type.IntegerValue))
+        Assert.True(sc.SNMPSet("enterprises.technovare.tnet300.player.playMedia.0", p.IPAddress, "public", "ide::video://two.mpg", SNMPLib.SNMPCommander.Type.StringValue))
+        st = IdleStatus(p)
+        Assert.True(st.VideoPlaying)
+        Assert.Equal("two.mpg", st.VideoFile)
+        Assert.False(st.BrowserPlaying)
+    End Sub
+
+    <Fact>
+    Public Sub APlayerThatStopsAnsweringDuringATransferEndsTheDownloadWithACommunicationError()
+        File.Delete(Path.Combine(PlayerFolder(1, 0), "three.mpg"))
+        Dim p As PlayerObj = Player(1, New PlayListObj("", New List(Of String) From {TempFile("three.mpg", "c")}))
+        Dim dd As New TNETLoader.DownloadData
+        dd.players = OnePlayer(p)
+        dd.serverFilePath = ""
+        dd.serverPort = 7898
+        dd.bAutoDetectServerIP = True
+        AddHandler Loader().TLEvent, Sub(eo)
+                                         If eo.Message = "Downloading file three.mpg ..." Then PauseSNMP(1, True)
+                                         If eo.EventType = TNETLoader.TLEventType.ETOperationComplete Then PauseSNMP(1, False)
+                                     End Sub
+        Try
+            Dim complete = Run("DOWNLOAD", dd).First(Function(eo) eo.EventType = TNETLoader.TLEventType.ETOperationComplete)
+            Assert.Equal("ERROR: SNMP Communication Error", complete.Message)
+        Finally
+            PauseSNMP(1, False)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AFetchEndingOutsideATransferWaitLeavesTheWorkerRunning()
+        ' As a window busy with an event of the worker while a player's fetch ends.
+        AddHandler Loader().TLEvent, Sub(eo)
+                                         If eo.Message = "Download complete for info.jpg" Then
+                                             Call New Net.WebClient().DownloadData("http://127.0.0.1:7898/info.jpg")
+                                             Threading.Thread.Sleep(1000)
+                                         End If
+                                     End Sub
+        Dim isd As New TNETLoader.InfoScreenData
+        isd.players = OnePlayer(Player(1))
+        isd.serverPort = 7898
+        Assert.Equal(0, Errors(Run("SHOW_INFO_SCREEN", isd, 60)))
+        Dim gfp As New TNETLoader.GetFileParms
+        gfp.player = Player(1)
+        Assert.Equal(0, Errors(Run("GET_FILES", gfp, 30)))
+    End Sub
+
+    <Fact>
+    Public Sub QueuedSNMPRequestsEachAnswerTheirOwnCaller()
+        Dim sc As SNMPLib.SNMPCommander = SNMPLib.SNMPCommander.Instance()
+        Dim oids As String() = {"enterprises.technovare.tnet300.system.tnetVersion.0", "enterprises.technovare.tnet300.media.freeSpace.0"}
+        Dim expected As New List(Of String)
+        Dim results As List(Of String)() = {New List(Of String), New List(Of String)}
+        For i As Integer = 0 To 1
+            Assert.True(sc.SNMPGet(oids(i), PlayerIP(1), "public"))
+            expected.Add(sc.SNMPResult)
+            Dim mine As List(Of String) = results(i)
+            Loader().SNMPGetCommand(PlayerIP(1), 161, oids(i), Sub(err, result) mine.Add(result))
+        Next
+        Assert.True(Loader().PerformAction("STOP_IDLE_LOOP", Nothing))
+        Dim stopAt As Date = Now.AddSeconds(20)
+        Do Until results(1).Count > 0 OrElse Now > stopAt
+            Threading.Thread.Sleep(100)
+        Loop
+        Threading.Thread.Sleep(2000)
+        Assert.Equal({expected(0)}, results(0).ToArray())
+        Assert.Equal({expected(1)}, results(1).ToArray())
     End Sub
 
     <Fact>
@@ -74,6 +144,15 @@ Public Class LoaderTests
         Assert.Equal(0, Errors(Run("DELETE_FILES", dfd)))
         Assert.False(File.Exists(Path.Combine(PlayerFolder(1, 0), "drop.mpg")))
         Assert.True(File.Exists(Path.Combine(PlayerFolder(1, 0), "keep.mpg")))
+
+        ' A player that does not answer counts an error, and the players after it are done.
+        Dim silent As PlayerObj = SilentPlayer()
+        silent.Tag = doomed
+        p.Tag = New SmartFileList
+        p.Tag.Add("keep.mpg", 0)
+        dfd.players = New List(Of PlayerObj) From {silent, p}
+        Assert.Equal(1, Errors(Run("DELETE_FILES", dfd)))
+        Assert.False(File.Exists(Path.Combine(PlayerFolder(1, 0), "keep.mpg")))
     End Sub
 
     <Fact>
@@ -121,6 +200,24 @@ Public Class LoaderTests
     End Sub
 
     <Fact>
+    Public Sub ABurningPlayerThatStopsAnsweringFailsTheUpgrade()
+        Dim ud As New TNETLoader.UpgradeData
+        ud.players = OnePlayer(Player(1))
+        ud.serverPort = 7898
+        ud.fileName = TempFile("fw300.bin", "f")
+        ud.IsFirmware = True
+        AddHandler Loader().TLEvent, Sub(eo)
+                                         If eo.Message.StartsWith("Firmware burning") Then PauseSNMP(1, True)
+                                         If eo.EventType = TNETLoader.TLEventType.ETOperationComplete Then PauseSNMP(1, False)
+                                     End Sub
+        Try
+            Assert.Equal(1, Errors(Run("FIRMWARE_UPGRADE", ud, 120)))
+        Finally
+            PauseSNMP(1, False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub XappLoadsWithThePlayersPasscodeOnlyAndIsErased()
         Dim lx As New TNETLoader.loadXAPP
         lx.player = Player(1)
@@ -150,6 +247,8 @@ Public Class LoaderTests
         cfg.removeConfiguration = True
         Assert.Equal(0, Errors(Run("SET_6BUTTON_CONFIGURATION", cfg)))
         Assert.False(File.Exists(Path.Combine(PlayerFolder(1, 4), "xappcfg.txt")))
+        cfg.player = SilentPlayer()
+        Assert.Equal(1, Errors(Run("SET_6BUTTON_CONFIGURATION", cfg)))
     End Sub
 
     <Fact>

@@ -29,6 +29,13 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub TheServerPortIsAWholeNumberFrom1To65535()
+        Assert.True(Utilities.ValidatePort("8080"))
+        Assert.False(Utilities.ValidatePort("80a"))
+        Assert.False(Utilities.ValidatePort("99999999999"))
+    End Sub
+
+    <Fact>
     Public Sub PlayListSurvivesSerializeAndDeSerialize()
         Dim plo As New PlayListObj("list", New List(Of String) From {"/media/a.mpg", "/media/b.mpg"})
         plo.TemplateEnabled = True

@@ -25,15 +25,6 @@ Public Class RegistrationTests
         End Using
     End Sub
 
-    ''' <summary>Pumps messages until until() or 10 s.</summary>
-    Private Shared Sub Pump(ByVal until As Func(Of Boolean))
-        Dim stopAt As Date = Now.AddSeconds(10)
-        Do Until until() OrElse Now > stopAt
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-    End Sub
-
     <Fact>
     Public Sub AWrongKeyIsRefusedAndOptionCodeStays()
         Dim before As String = Global.NortaLor.My.Settings.OptionCode

@@ -58,35 +58,31 @@ Namespace Global.SNMPLib
         End Function
 
         Public Function SNMPGet(ByVal oidName As String, ByVal ip As String, ByVal community As String) As Boolean
-            Return Uninterrupted(Function()
-                SyncLock mLock
-                    Dim oid As String = Resolve(oidName)
-                    If oid Is Nothing Then Return False
-                    Return Request(PDU_GET, oid, BER.Encode(&H5, New Byte() {}), ip, community, Nothing)
-                End SyncLock
-            End Function)
+            SyncLock mLock
+                Dim oid As String = Resolve(oidName)
+                If oid Is Nothing Then Return False
+                Return Request(PDU_GET, oid, BER.Encode(&H5, New Byte() {}), ip, community, Nothing)
+            End SyncLock
         End Function
 
         ''' <summary>
         ''' value is a String or an Integer; it is sent as an INTEGER or an OCTET STRING after type.
         ''' </summary>
         Public Function SNMPSet(ByVal oidName As String, ByVal ip As String, ByVal community As String, ByVal value As Object, ByVal type As SNMPCommander.Type) As Boolean
-            Return Uninterrupted(Function()
-                SyncLock mLock
-                    Dim oid As String = Resolve(oidName)
-                    If oid Is Nothing Then Return False
-                    If type = SNMPCommander.Type.AutoDetect Then
-                        type = SyntaxType(oidName)
-                    End If
-                    Dim encoded As Byte()
-                    If type = SNMPCommander.Type.IntegerValue Then
-                        encoded = BER.EncodeInteger(Convert.ToInt64(value))
-                    Else
-                        encoded = BER.Encode(&H4, Encoding.UTF8.GetBytes(CStr(value)))
-                    End If
-                    Return Request(PDU_SET, oid, encoded, ip, community, Nothing)
-                End SyncLock
-            End Function)
+            SyncLock mLock
+                Dim oid As String = Resolve(oidName)
+                If oid Is Nothing Then Return False
+                If type = SNMPCommander.Type.AutoDetect Then
+                    type = SyntaxType(oidName)
+                End If
+                Dim encoded As Byte()
+                If type = SNMPCommander.Type.IntegerValue Then
+                    encoded = BER.EncodeInteger(Convert.ToInt64(value))
+                Else
+                    encoded = BER.Encode(&H4, Encoding.UTF8.GetBytes(CStr(value)))
+                End If
+                Return Request(PDU_SET, oid, encoded, ip, community, Nothing)
+            End SyncLock
         End Function
 
         ''' <summary>
@@ -94,59 +90,28 @@ Namespace Global.SNMPLib
         ''' (noSuchName). Each row is "column.index: value".
         ''' </summary>
         Public Function SNMPWalk(ByVal oidName As String, ByVal ip As String, ByVal community As String) As Boolean
-            Return Uninterrupted(Function()
-                SyncLock mLock
-                    SNMPWalkResults = New List(Of String)
-                    Dim root As String = Resolve(oidName)
-                    If root Is Nothing Then Return False
-                    Dim session As Global.NortaLor.UDPSession = StartSession()
-                    Try
-                        Dim oid As String = root
-                        Do
-                            Dim nextOid As String = Nothing
-                            If Not Exchange(session, PDU_GETNEXT, oid, BER.Encode(&H5, New Byte() {}), ip, community, nextOid) Then
-                                ' noSuchName on GetNext is v1's end of the MIB.
-                                Return SNMPResult.StartsWith("noSuchName")
-                            End If
-                            If Not nextOid.StartsWith(root & ".") Then Exit Do
-                            SNMPWalkResults.Add(NameFor(nextOid) & ": " & SNMPResult)
-                            oid = nextOid
-                        Loop
-                    Finally
-                        session.StopSession()
-                    End Try
-                    Return True
-                End SyncLock
-            End Function)
-        End Function
-
-        ''' <summary>
-        ''' TNETLoader.WakeUp interrupts its worker (Thread.Interrupt) when a download ends, to cut a
-        ''' sleep short. It must not break an SNMP call off halfway, so each call runs on a pool thread
-        ''' and the caller waits for it through any interrupt.
-        ''' </summary>
-        Private Function Uninterrupted(ByVal work As Func(Of Boolean)) As Boolean
-            Dim ok As Boolean
-            Dim failure As Exception = Nothing
-            Dim done As New ManualResetEvent(False)
-            ThreadPool.QueueUserWorkItem(Sub(state)
-                                             Try
-                                                 ok = work()
-                                             Catch ex As Exception
-                                                 failure = ex
-                                             Finally
-                                                 done.Set()
-                                             End Try
-                                         End Sub)
-            Do
+            SyncLock mLock
+                SNMPWalkResults = New List(Of String)
+                Dim root As String = Resolve(oidName)
+                If root Is Nothing Then Return False
+                Dim session As Global.NortaLor.UDPSession = StartSession()
                 Try
-                    done.WaitOne()
-                    Exit Do
-                Catch ex As ThreadInterruptedException
+                    Dim oid As String = root
+                    Do
+                        Dim nextOid As String = Nothing
+                        If Not Exchange(session, PDU_GETNEXT, oid, BER.Encode(&H5, New Byte() {}), ip, community, nextOid) Then
+                            ' noSuchName on GetNext is v1's end of the MIB.
+                            Return SNMPResult.StartsWith("noSuchName")
+                        End If
+                        If Not nextOid.StartsWith(root & ".") Then Exit Do
+                        SNMPWalkResults.Add(NameFor(nextOid) & ": " & SNMPResult)
+                        oid = nextOid
+                    Loop
+                Finally
+                    session.StopSession()
                 End Try
-            Loop
-            If failure IsNot Nothing Then Throw failure
-            Return ok
+                Return True
+            End SyncLock
         End Function
 
         Private Function Request(ByVal pduType As Byte, ByVal oid As String, ByVal value As Byte(), ByVal ip As String, ByVal community As String, ByRef replyOid As String) As Boolean

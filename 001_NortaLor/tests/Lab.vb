@@ -32,6 +32,17 @@ Public Module Lab
         Diagnostics.Process.Start("kill", If(paused, "-STOP ", "-CONT ") & pid).WaitForExit()
     End Sub
 
+    ''' <summary>
+    ''' Pauses player i's snmpd from the loader's first message that starts with message on, and
+    ''' lets it go on at the operation's completion, so that Run finds the players answering.
+    ''' </summary>
+    Public Sub PauseSNMPFrom(ByVal i As Integer, ByVal message As String)
+        AddHandler Loader().TLEvent, Sub(eo)
+                                         If eo.Message.StartsWith(message) Then PauseSNMP(i, True)
+                                         If eo.EventType = TNETLoader.TLEventType.ETOperationComplete Then PauseSNMP(i, False)
+                                     End Sub
+    End Sub
+
     ''' <summary>Pumps messages until until() or the seconds have passed.</summary>
     Public Sub Pump(ByVal until As Func(Of Boolean), Optional ByVal seconds As Integer = 10)
         Dim stopAt As Date = Now.AddSeconds(seconds)

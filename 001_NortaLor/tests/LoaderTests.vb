@@ -72,10 +72,7 @@ Public Class LoaderTests
         dd.serverFilePath = ""
         dd.serverPort = 7898
         dd.bAutoDetectServerIP = True
-        AddHandler Loader().TLEvent, Sub(eo)
-                                         If eo.Message = "Downloading file three.mpg ..." Then PauseSNMP(1, True)
-                                         If eo.EventType = TNETLoader.TLEventType.ETOperationComplete Then PauseSNMP(1, False)
-                                     End Sub
+        PauseSNMPFrom(1, "Downloading file three.mpg")
         Try
             Dim complete = Run("DOWNLOAD", dd).First(Function(eo) eo.EventType = TNETLoader.TLEventType.ETOperationComplete)
             Assert.Equal("ERROR: SNMP Communication Error", complete.Message)
@@ -206,10 +203,7 @@ Public Class LoaderTests
         ud.serverPort = 7898
         ud.fileName = TempFile("fw300.bin", "f")
         ud.IsFirmware = True
-        AddHandler Loader().TLEvent, Sub(eo)
-                                         If eo.Message.StartsWith("Firmware burning") Then PauseSNMP(1, True)
-                                         If eo.EventType = TNETLoader.TLEventType.ETOperationComplete Then PauseSNMP(1, False)
-                                     End Sub
+        PauseSNMPFrom(1, "Firmware burning")
         Try
             Assert.Equal(1, Errors(Run("FIRMWARE_UPGRADE", ud, 120)))
         Finally

@@ -26,8 +26,7 @@ public Attrib(Parser yyp, string o) : base((syntax)yyp) {
 /// becomes "a \r\nb \r\n", and an empty string becomes " \r\n". A null s throws at Split.
 /// </summary>
 private string Fix(string s) {
-      var x = s;
-      var v = x.Split('\n');
+      var v = s.Split('\n');
       var e="";
       for(int i=0;i<v.Length;i++) {
         e = e+v[i].Trim()+" \r\n";

@@ -17,7 +17,7 @@ Public Class TNETLoader
         Me.m_IdleStateData = New IdleStateData
     End Sub
 
-    Private Function PreChecks(ByVal Action As String, ByVal ActionData As Object) As Object
+    Private Function PreChecks(ByVal Action As String, ByVal ActionData As Object) As Boolean
 
         ' Busy covers only the command the worker is running. Actions queued but not yet popped do
         ' not count, so two quick calls can both be accepted.
@@ -697,7 +697,7 @@ CHECK_CANCEL:
                             Else
                                 Me.RaiseTLEvent(TLEventType.ETMessage, player, "deleting " & sfi2.Name & "... ", Nothing)
                                 Dim ntries As Integer = 30
-                                Dim bRemovedFromList As Boolean
+                                Dim bStillListed As Boolean
 
                                 ' Polls the listing every 2 seconds, up to 30 times (about a
                                 ' minute), until the name no longer appears. A failed walk also
@@ -711,7 +711,7 @@ CHECK_CANCEL:
                                     End If
 
                                     System.Threading.Thread.Sleep(2000)
-                                    bRemovedFromList = False
+                                    bStillListed = False
                                     If sc.SNMPWalk("enterprises.technovare.tnet300.media.fileListingTable.dirListingEntry", player.IPAddress, "public") Then
                                         For Each sStatus In sc.SNMPWalkResults
                                             ' Only the text between the first and second ':' is
@@ -722,14 +722,14 @@ CHECK_CANCEL:
                                             If saTmp7.Length > 1 Then
                                                 sStatus = saTmp7(1).Trim(sep4)
                                                 If (sStatus = sfi2.Name) Then
-                                                    bRemovedFromList = True
+                                                    bStillListed = True
                                                 End If
                                             End If
                                         Next
                                     End If
                                     ntries -= 1
 
-                                Loop While (bRemovedFromList And ntries)
+                                Loop While (bStillListed And ntries)
 
                                 If (ntries = 0) Then
                                     Me.RaiseTLEvent(TLEventType.ETError, player, "UNABLE TO DELETE" & sfi2.Name & vbCrLf, Nothing)
@@ -1009,7 +1009,7 @@ CHECK_CANCEL:
         Dim PL As System.Collections.Generic.List(Of PlayerObj) = DD.players
         Dim player As PlayerObj
         Dim sCmp As SNMPCommander
-        Dim bFileDeleted As Boolean
+        Dim bStillListed As Boolean
         Dim nTries As Integer
         Dim sStatus As String
         Dim sfl As SmartFileList 'file list to delete
@@ -1035,9 +1035,7 @@ CHECK_CANCEL:
 
             If sfl.Count Then
                 For Each sfi In sfl.List
-                    Dim sname As String = sfi.Name
-
-                    If Not sCmp.SNMPSet("enterprises.technovare.tnet300.media.deleteMediaFile.0", player.IPAddress, "public", sname, SNMPCommander.Type.StringValue) Then
+                    If Not sCmp.SNMPSet("enterprises.technovare.tnet300.media.deleteMediaFile.0", player.IPAddress, "public", sfi.Name, SNMPCommander.Type.StringValue) Then
                         Me.RaiseTLEvent(TLEventType.ETError, player, "deleteMediaFile failed for " & sfi.Name, Nothing)
                         nErrors += 1
                         Continue For
@@ -1053,7 +1051,7 @@ CHECK_CANCEL:
                             End If
 
                             System.Threading.Thread.Sleep(2000)
-                            bFileDeleted = False
+                            bStillListed = False
                             If sCmp.SNMPWalk("enterprises.technovare.tnet300.media.fileListingTable.dirListingEntry", player.IPAddress, "public") Then
 
                                 For Each sStatus In sCmp.SNMPWalkResults
@@ -1062,14 +1060,14 @@ CHECK_CANCEL:
                                     If saTmp7.Length > 1 Then
                                         sStatus = saTmp7(1).Trim(sep4)
                                         If sStatus = sfi.Name Then
-                                            bFileDeleted = True
+                                            bStillListed = True
                                         End If
                                     End If
                                 Next
                             End If
                             nTries -= 1
 
-                        Loop While bFileDeleted And nTries
+                        Loop While bStillListed And nTries
                         If nTries = 0 Then
                             Me.RaiseTLEvent(TLEventType.ETError, player, "UNABLE TO DELETE" & sfi.Name & vbCrLf, Nothing)
                             nErrors += 1
@@ -1094,10 +1092,7 @@ CHECK_CANCEL:
     ''' </summary>
     Private Sub RunGetFiles(ByVal GFP As GetFileParms)
 
-        Dim player As PlayerObj
-        player = GFP.player
-
-        If Me.GetExistingFilesTLEvent(player) Then
+        If Me.GetExistingFilesTLEvent(GFP.player) Then
             Me.RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "Get file operation complete", New CompleteStatus(0, False))
         Else
             Me.RaiseTLEvent(TLEventType.ETOperationComplete, Nothing, "Get file operation complete", New CompleteStatus(1, False))
@@ -1345,7 +1340,6 @@ CHECK_CANCEL:
         Dim sTmp As String
         Dim saTmp2() As String
         Dim saTmp3() As String
-        Dim lTmp1 As Long
         Dim lsize As New List(Of Long)
         Dim lsizendx As Integer
         Dim sfi As SmartFileItem
@@ -1373,8 +1367,7 @@ CHECK_CANCEL:
                     Dim sep4() As Char = {Chr(32)}
                     If saTmp3.Length > 1 Then
                         sTmp = saTmp3(1).Trim(sep4)
-                        lTmp1 = Convert.ToInt64(sTmp)
-                        lsize.Add(lTmp1)
+                        lsize.Add(Convert.ToInt64(sTmp))
                     End If
                 End If
 
@@ -1570,7 +1563,7 @@ CHECK_CANCEL:
     Private Function WaitTransfer(ByVal p As PlayerObj, ByRef errmsg As String) As Boolean
 
         Dim sc As SNMPCommander = SNMPCommander.Instance()
-        Dim nnntries As Integer
+        Dim nCommTriesLeft As Integer
         Dim bDone As Boolean
         Dim success As Boolean
         Dim nNumberofTries As Integer
@@ -1579,7 +1572,7 @@ CHECK_CANCEL:
         nNumberofTries = 6
 
         success = False
-        nnntries = 3
+        nCommTriesLeft = 3
 
         Do
 
@@ -1595,7 +1588,7 @@ CHECK_CANCEL:
 
 
             If sc.SNMPGet("enterprises.technovare.tnet300.media.transferControl.0", p.IPAddress, "public") Then
-                nnntries = 3
+                nCommTriesLeft = 3
 
                 ' The reply is converted to a Char, its first character, before the digit test. A
                 ' non-numeric reply is reported, and the poll still counts toward the limit.
@@ -1657,8 +1650,8 @@ CHECK_CANCEL:
                 End If
 
             Else
-                nnntries -= 1
-                If nnntries = 0 Then 'one comm error after transfer is done we don't want to spin 
+                nCommTriesLeft -= 1
+                If nCommTriesLeft = 0 Then 'one comm error after transfer is done we don't want to spin 
                     errmsg = "Download Status: SNMP Communication error"
                     Me.RaiseTLEvent(TLEventType.ETMessage, p, errmsg, Nothing)
                     bDone = True
@@ -1730,7 +1723,7 @@ CHECK_CANCEL:
         Select Case etype
             Case CLWebServer.MyWebServer.WebServerEventType.ETDownloadProgress
                 ed3 = CType(edata, CLWebServer.MyWebServer.ed_download_progress)
-                Dim pc As New TNETLoader.ProgressCounterData(CLng(ed3.downloaded_size), ed3.percent_complete)
+                Dim pc As New TNETLoader.ProgressCounterData(ed3.downloaded_size, ed3.percent_complete)
                 Me.RaiseTLEvent(TLEventType.ETProgressCounter, Nothing, "download in progress", pc)
             Case CLWebServer.MyWebServer.WebServerEventType.ETStartDownload
 
@@ -1818,11 +1811,9 @@ CHECK_CANCEL:
     ''' </summary>
     Private Sub RaiseTLEvent(ByVal et As TLEventType, ByVal po As PlayerObj, ByVal msg As String, ByVal EventData As Object)
 
-        Dim ts As DateTime
         Dim tleo As New TLEventObj
 
-        ts = Now()
-        tleo.TimeStamp = ts
+        tleo.TimeStamp = Now()
         tleo.EventType = et
         tleo.EventTypeData = EventData
 
@@ -2129,7 +2120,6 @@ CHECK_CANCEL:
         Dim player As PlayerObj
         Dim sCmp As SNMPCommander
         Dim rCpl As ResolutionData
-        Dim state As Integer
 
         NumberOfErrors = 0
         sCmp = SNMPCommander.Instance()
@@ -2239,7 +2229,7 @@ CHECK_CANCEL:
         Else
 
             Dim bExitLoop As Boolean = False
-            Dim errcout As Integer = 0
+            Dim errCount As Integer = 0
             Dim errString As String = ""
             ' First good read moves to "Still Waiting". State '7' then moves to "Format Started",
             ' the next read moves to "Formatting", and 'B' during "Formatting" ends the loop. A
@@ -2256,15 +2246,15 @@ CHECK_CANCEL:
                 End If
 
                 If Not sCmp.SNMPGet("enterprises.technovare.tnet300.system.mediaStatus.0", FD.PlayerIP, "public") Then
-                    errcout += 1
+                    errCount += 1
                     ' Three failed reads in a row end the loop; any good read resets the count.
-                    If errcout > 2 Then
+                    If errCount > 2 Then
                         Me.RaiseTLEvent(TLEventType.ETError, Nothing, "Failed to read media status, " & sCmp.SNMPResult, Nothing)
                         rvalue += 1
                         bExitLoop = True
                     End If
                 Else
-                    errcout = 0
+                    errCount = 0
 
                     Dim ddq As String = SNMPDeQuote(sCmp.SNMPResult)
                     'code (code)
@@ -2280,12 +2270,8 @@ CHECK_CANCEL:
 
 
                     Dim nPercent As Integer
-                    Dim scnt As String
-                    Dim nVal As Integer
-                    nPercent = 0
 
-                    scnt = ddq.Chars(8) & ddq.Chars(9)
-                    nVal = Convert.ToInt32(scnt, 16)
+                    nPercent = Convert.ToInt32(ddq.Chars(8) & ddq.Chars(9), 16)
 
                     Select Case nState
                         Case "0"
@@ -2327,7 +2313,7 @@ CHECK_CANCEL:
                                 sState = "Formatting"
 
                             Case "Formatting"
-                                Me.RaiseTLEvent(TLEventType.ETMessage, Nothing, "Formatting in progress: code(" & ddq & ") %" & nVal, Nothing)
+                                Me.RaiseTLEvent(TLEventType.ETMessage, Nothing, "Formatting in progress: code(" & ddq & ") %" & nPercent, Nothing)
                                 If nState = "B" Then
                                     bExitLoop = True
                                 End If
@@ -2461,7 +2447,7 @@ CHECK_CANCEL:
 
 
         ' Three failed reads in a row, with no good read between them, fail the player polled.
-        Dim nnntries As Integer = 3
+        Dim nCommTriesLeft As Integer = 3
         Do
 
             For Each p As PlayerObj In Bl
@@ -2477,7 +2463,7 @@ CHECK_CANCEL:
                 End If
 
                 If sCmp.SNMPGet("enterprises.technovare.tnet300.media.transferControl.0", p.IPAddress, "public") Then
-                    nnntries = 3
+                    nCommTriesLeft = 3
 
                     If Not Char.IsDigit(sCmp.SNMPResult) Then
                         'this is just an issue of reading the result
@@ -2519,8 +2505,8 @@ CHECK_CANCEL:
                     End If
                 Else
 
-                    nnntries -= 1
-                    If nnntries = 0 Then
+                    nCommTriesLeft -= 1
+                    If nCommTriesLeft = 0 Then
                         Me.RaiseTLEvent(TLEventType.ETMessage, p, "Communication Error", Nothing)
                         Bl.Remove(p)
                         fl.Add(p)
@@ -2571,7 +2557,7 @@ CHECK_CANCEL:
     Private Function WaitFirmwareBurning(ByVal p As PlayerObj) As Boolean
 
         Dim sc As SNMPCommander = SNMPCommander.Instance()
-        Dim nnntries As Integer
+        Dim nCommTriesLeft As Integer
         Dim bDone As Boolean
         Dim success As Boolean
         Dim nNumberofTries As Integer
@@ -2580,7 +2566,7 @@ CHECK_CANCEL:
         nNumberofTries = 6
 
         success = False
-        nnntries = 3
+        nCommTriesLeft = 3
 
         Do
 
@@ -2594,7 +2580,7 @@ CHECK_CANCEL:
 
             If sc.SNMPGet("enterprises.technovare.tnet300.media.transferControl.0", p.IPAddress, "public") Then
 
-                nnntries = 3
+                nCommTriesLeft = 3
 
                 If Not Char.IsDigit(sc.SNMPResult) Then
                     'this is just an issue of reading the result
@@ -2664,8 +2650,8 @@ CHECK_CANCEL:
                 End If
             Else
 
-                nnntries -= 1
-                If nnntries = 0 Then
+                nCommTriesLeft -= 1
+                If nCommTriesLeft = 0 Then
                     bDone = True
                 End If
             End If
@@ -2737,9 +2723,8 @@ CHECK_CANCEL:
             Else
                 Dim macObject As Object = sCmp.SNMPResultObject
                 If Not IsNothing(macObject) Then
-                    Dim ot As String = macObject.GetType.ToString
                     Dim osValue As X690.OctetString
-                    If ot = "X690.OctetString" Then
+                    If macObject.GetType.ToString = "X690.OctetString" Then
                         osValue = CType(macObject, X690.OctetString)
                         ' Bytes in hex joined by '-'; any other result type leaves "?".
                         sMacAddress = HexEncoding.HexToStringWithDelimeter(osValue.octVal, "-")
@@ -3184,7 +3169,7 @@ CHECK_CANCEL:
     Private Function WaitTransferXAPP(ByVal p As PlayerObj, ByRef errmsg As String) As Boolean
 
         Dim sc As SNMPCommander = SNMPCommander.Instance()
-        Dim nnntries As Integer
+        Dim nCommTriesLeft As Integer
         Dim bDone As Boolean
         Dim success As Boolean
         Dim nNumberofTries As Integer
@@ -3193,7 +3178,7 @@ CHECK_CANCEL:
         nNumberofTries = 6
 
         success = False
-        nnntries = 3
+        nCommTriesLeft = 3
 
         Do
 
@@ -3207,7 +3192,7 @@ CHECK_CANCEL:
 
             If sc.SNMPGet("enterprises.technovare.tnet300.media.transferControl.0", p.IPAddress, "public") Then
 
-                nnntries = 3
+                nCommTriesLeft = 3
 
                 If Not Char.IsDigit(sc.SNMPResult) Then
                     'this is just an issue of reading the result
@@ -3265,8 +3250,8 @@ CHECK_CANCEL:
                 End If
 
             Else
-                nnntries -= 1
-                If nnntries = 0 Then 'one comm error after transfer is done we don't want to spin 
+                nCommTriesLeft -= 1
+                If nCommTriesLeft = 0 Then 'one comm error after transfer is done we don't want to spin 
                     Me.RaiseTLEvent(TLEventType.ETMessage, p, "Download Status: SNMP Communication error", Nothing)
                     bDone = True
                 End If
@@ -3446,8 +3431,7 @@ CHECK_CANCEL:
                             Dim sep4() As Char = {Chr(32)}
                             If saTmp7.Length > 1 Then
                                 it1 = saTmp7(1).Trim(sep4)
-                                Dim lTmp1 As Long = Convert.ToInt64(it1)
-                                existingFileSizes.Add(lTmp1)
+                                existingFileSizes.Add(Convert.ToInt64(it1))
                             End If
                         End If
 

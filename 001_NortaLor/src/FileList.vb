@@ -37,8 +37,7 @@ Public Class FileList
     End Class
 
     Public Sub Add(ByVal name As String, ByVal size As Int64)
-        Dim fptr As New FileObj(name, size)
-        list.Add(fptr)
+        list.Add(New FileObj(name, size))
     End Sub
 
     Public Sub Clear()
@@ -56,18 +55,18 @@ Public Class FileList
     ''' </summary>
     Public Function NotInThisList(ByVal fl As FileList) As FileList
         Dim fptr As FileObj
-        Dim exist As Boolean
+        Dim notFound As Boolean
         Dim fptr2 As FileObj
         Dim tfl As New FileList()
 
         For Each fptr In list
-            exist = True
+            notFound = True
             For Each fptr2 In fl.FList
                 If (fptr.Name = fptr2.Name) AndAlso (fptr.Size = fptr2.Size) Then
-                    exist = False
+                    notFound = False
                 End If
             Next
-            If True = exist Then
+            If True = notFound Then
                 tfl.Add(fptr.Name, fptr.Size)
             End If
         Next
@@ -137,8 +136,8 @@ Public Class FileList
         Dim tstr As String
         tstr = ""
 
-        For Each fptr3 As FileObj In list
-            tstr = tstr & fptr3.Name & vbCrLf
+        For Each fptr As FileObj In list
+            tstr = tstr & fptr.Name & vbCrLf
         Next
         Return tstr
     End Function
@@ -181,10 +180,10 @@ Public Class FileList
         Dim hashmap As New Dictionary(Of String, Integer)
         Dim tmplist As New List(Of FileObj)
 
-        For Each deblah As FileObj In list
-            If Not hashmap.ContainsKey(deblah.Name) Then
-                hashmap.Add(deblah.Name, 0)
-                tmplist.Add(deblah)
+        For Each fptr As FileObj In list
+            If Not hashmap.ContainsKey(fptr.Name) Then
+                hashmap.Add(fptr.Name, 0)
+                tmplist.Add(fptr)
             End If
         Next
         ' This empties the old list object, so a list taken earlier from FList is left empty and
@@ -216,18 +215,18 @@ Public Class FileList
     ''' </summary>
     Public Function NotInThisListNameOnly(ByVal fl As FileList) As FileList
         Dim fptr As FileObj
-        Dim exist As Boolean
+        Dim notFound As Boolean
         Dim fptr2 As FileObj
         Dim tfl As New FileList()
 
         For Each fptr In list
-            exist = True
+            notFound = True
             For Each fptr2 In fl.FList
                 If (fptr.Name = fptr2.Name) Then
-                    exist = False
+                    notFound = False
                 End If
             Next
-            If True = exist Then
+            If True = notFound Then
                 tfl.Add(fptr.Name, fptr.Size)
             End If
         Next

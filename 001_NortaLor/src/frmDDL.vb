@@ -55,13 +55,13 @@ Public Class frmDDL
     End Class
 
     Private Sub lstFiles_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles lstFiles.DragDrop
-        Dim FileList() As String
+        Dim droppedFiles() As String
         Dim indx As Integer
 
         'get file list
-        FileList = CType(e.Data.GetData(DataFormats.FileDrop), System.String())
-        For indx = 0 To FileList.GetUpperBound(0)
-            Me.AddListBoxItem(FileList(indx))
+        droppedFiles = CType(e.Data.GetData(DataFormats.FileDrop), System.String())
+        For indx = 0 To droppedFiles.GetUpperBound(0)
+            Me.AddListBoxItem(droppedFiles(indx))
         Next
     End Sub
 
@@ -256,7 +256,7 @@ Public Class frmDDL
         lstFiles.Items.Clear()
     End Sub
 
-    Private Sub DeletedSelected()
+    Private Sub DeleteSelected()
         Dim objItem As Object
         Dim objList As New List(Of Object)
 
@@ -276,17 +276,15 @@ Public Class frmDDL
     End Sub
 
     Private Sub DeleteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteToolStripMenuItem.Click
-        DeletedSelected()
+        DeleteSelected()
     End Sub
 
     Private Sub btnClearSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearSelected.Click
-        DeletedSelected()
+        DeleteSelected()
     End Sub
 
     Private Sub btnOPEN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOPEN.Click
-        Dim strTemp As String = "", lstDirFiles As List(Of String)
-        Dim fDialog As New OpenFileDialog, li As PlaylistItem
-        lstDirFiles = New List(Of String)
+        Dim fDialog As New OpenFileDialog
 
         'pick a file with name box, but a single file.  filter only on extensions
         fDialog.Filter = "List File (*.lst)|*.lst"
@@ -311,17 +309,17 @@ Public Class frmDDL
     End Sub
 
     Private Sub CutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CutToolStripMenuItem.Click
-        ' Copying must happen before DeletedSelected. Once the items are removed, nothing is left
+        ' Copying must happen before DeleteSelected. Once the items are removed, nothing is left
         ' selected to copy.
         My.Computer.Clipboard.Clear()
         For Each strFile As PlaylistItem In lstFiles.SelectedItems
             My.Computer.Clipboard.SetText(My.Computer.Clipboard.GetText & vbCrLf & strFile.FullPath)
         Next
-        DeletedSelected()
+        DeleteSelected()
     End Sub
 
     Private Sub lstFiles_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstFiles.KeyDown
-        If e.KeyCode = Keys.Delete Then DeletedSelected()
+        If e.KeyCode = Keys.Delete Then DeleteSelected()
     End Sub
 
     ''' <summary>
@@ -407,7 +405,6 @@ Public Class frmDDL
 
     Private Function ReadXMLPlayList(ByVal file As String) As Boolean
         Dim retVal As Boolean = True
-        Dim diagMessage As String
         Dim strXML As String = GetFileContents(file)
         ' A read error and an empty file both end up here and count as failure.
         If strXML.Length = 0 Then Return False
@@ -422,23 +419,19 @@ Public Class frmDDL
         Return retVal
     End Function
     Private Function WriteXMLPlayList(ByVal file As String) As Boolean
-        Dim retVal As Boolean = True
-        Dim plo As PlayListObj = GetPlayListObj()
-        Return SaveTextToFile(plo.Serialize, file)
+        Return SaveTextToFile(GetPlayListObj().Serialize, file)
     End Function
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         Dim fDialog As New OpenFileDialog
-        Dim lstDirFiles As New List(Of String)
-        Dim selectedFiles() As String, aFile As String
+        Dim aFile As String
         ' The "All files" entry lets files of any extension be added.
         fDialog.Filter = "Video files |*.mpg;*.wmv;*.ts;*.mpeg;*.avi;*.mp1;*.mp2;*.mp3;*.mp4;*.m1v;*.m2v;*.mov;*.mpa;*.mpv|All files|*.*"
         fDialog.Multiselect = True
         If fDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
         'Add to listbox the filenames based on the check box settings
-        selectedFiles = fDialog.FileNames
-        For Each aFile In selectedFiles
+        For Each aFile In fDialog.FileNames
             AddListBoxItem(aFile)
         Next
     End Sub
@@ -470,12 +463,12 @@ Public Class frmDDL
     Optional ByVal ErrInfo As String = "") _
     As Boolean
         Dim bAns As Boolean = False
-        Dim objReader As StreamWriter
+        Dim objWriter As StreamWriter
         Try
             ' StreamWriter overwrites an existing file.
-            objReader = New StreamWriter(FullPath)
-            Using objReader
-                objReader.Write(strData)
+            objWriter = New StreamWriter(FullPath)
+            Using objWriter
+                objWriter.Write(strData)
             End Using
             ' Set only after both the write and the close succeed.
             bAns = True
@@ -497,7 +490,6 @@ Public Class frmDDL
 
     Private Sub btnTemplateBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim fDialog As New OpenFileDialog
-        Dim lstDirFiles As New List(Of String)
         fDialog.Filter = "HTML files (*.htm,*.html) |*.htm;*.html"
         fDialog.Multiselect = False
         If fDialog.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
@@ -513,6 +505,5 @@ Public Class frmDDL
     End Sub
 
     Private Sub chkbDoNotRefresh_CheckedChanged(sender As Object, e As EventArgs)
-        Dim is_trash As Boolean = True
     End Sub
 End Class

@@ -25,7 +25,7 @@ Public Class DialogSelectPlayer
         FillPlayerList()
         ' Clearing the preset after filling means it applies to this load only, so a later showing
         ' does not reuse it.
-        m_SelectedPlayerIP = New String("")
+        m_SelectedPlayerIP = ""
     End Sub
     Private Sub FillPlayerList()
 

@@ -146,11 +146,9 @@ Public Class PlayerDataObj
             If Not IsDBNull(dr.Item("Play List")) Then
                 Dim plstr As String = dr.Item("Play List")
                 plo = PlayListObj.DeSerialize(plstr)
-                Dim obj = New PlayerObj(PlayerName, ip, plo)
-                L.Add(obj)
+                L.Add(New PlayerObj(PlayerName, ip, plo))
             Else
-                Dim obj = New PlayerObj(PlayerName, ip)
-                L.Add(obj)
+                L.Add(New PlayerObj(PlayerName, ip))
             End If
         Next
         Return L

@@ -203,9 +203,9 @@ Public Class Utilities
     ''' <summary>
     ''' Only DataException is caught here; other exceptions reach the caller.
     ''' </summary>
-    Public Shared Sub ClearTable(ByVal table As DataSet)
+    Public Shared Sub ClearTable(ByVal ds As DataSet)
         Try
-            table.Clear()
+            ds.Clear()
         Catch e As DataException
             Console.WriteLine("Exception of type {0} occurred.", e.GetType.ToString)
         End Try

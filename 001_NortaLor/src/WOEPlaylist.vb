@@ -29,11 +29,7 @@ Public Class WOEPlaylist
 
     'read the playlist and populate the list
     Public Function ReadPlayList(ByVal file As String) As Boolean
-        Dim retval As Boolean
-
-        retval = ReadXMLPlayList(file)
-
-        Return (retval)
+        Return ReadXMLPlayList(file)
     End Function
 
     'Inner class to compare spot keys
@@ -72,10 +68,9 @@ Public Class WOEPlaylist
     Private Function ReadXMLPlayList(ByVal file As String) As Boolean
         Dim nNumberOfAttributes, nNumberOfComments, nNumberOfDoctype, nNumberOfEntity, nNumberOfProcessingInstructions, nNumberOfWhitespace, nNumberOfDeclaration As Integer
         Dim retval As Boolean = True
-        Dim alist As New WOEPlaylist.WOEICompare
         ' Keys are ordered by WOEICompare, so values come out in spot-number order.
-        Dim sortlist As New SortedList(alist)
-        Dim currentkey As String = New String("")
+        Dim sortlist As New SortedList(New WOEICompare)
+        Dim currentkey As String = ""
 
         Dim textReader As XmlTextReader = Nothing
         Try
@@ -88,20 +83,20 @@ Public Class WOEPlaylist
             While textReader.Read()
                 Select Case textReader.NodeType
                     Case XmlNodeType.XmlDeclaration
-                        Console.WriteLine("Declaration:" & textReader.Name.ToString())
+                        Console.WriteLine("Declaration:" & textReader.Name)
                         nNumberOfDeclaration += 1
                     Case XmlNodeType.Comment
-                        Console.WriteLine("Comment:" & textReader.Name.ToString())
+                        Console.WriteLine("Comment:" & textReader.Name)
                         nNumberOfComments += 1
                     Case XmlNodeType.Attribute
-                        Console.WriteLine("Attribute:" & textReader.Name.ToString())
+                        Console.WriteLine("Attribute:" & textReader.Name)
                         ' Add on to output to screen.
                         If vName = "spot" Then
-                            currentkey = textReader.Value.ToString
+                            currentkey = textReader.Value
                         End If
                         nNumberOfAttributes += 1
                     Case XmlNodeType.Text
-                        Console.WriteLine("Text:" & textReader.Value.ToString())
+                        Console.WriteLine("Text:" & textReader.Value)
                         If vName = "video" Then
                             'add the item under the key of the last spot visited.
                             If currentkey.Length <> 0 Then
@@ -111,56 +106,56 @@ Public Class WOEPlaylist
                                     bBreak = True
                                     mLastError = "duplicate key error for: " & currentkey
                                 Else
-                                    sortlist.Add(currentkey, textReader.Value.ToString)
+                                    sortlist.Add(currentkey, textReader.Value)
                                 End If
                             End If
                         End If
                     Case XmlNodeType.Element
-                        vName = textReader.Name.ToString
+                        vName = textReader.Name
                         'Check the names of some basic tags using a simple compare and ignore all else.
-                        If textReader.Name.ToString() = "xml" Then
+                        If textReader.Name = "xml" Then
 
-                        ElseIf textReader.Name.ToString() = "video" Then
+                        ElseIf textReader.Name = "video" Then
 
-                        ElseIf textReader.Name.ToString() = "layout" Then
+                        ElseIf textReader.Name = "layout" Then
 
-                        ElseIf textReader.Name.ToString() = "spot" Then
+                        ElseIf textReader.Name = "spot" Then
                             'Take the attributes of the spot with the elements inside
                             If textReader.AttributeCount > 0 Then
                                 ' Every attribute value overwrites the key, so the last attribute
                                 ' of a spot becomes its key, whatever its name.
                                 While textReader.MoveToNextAttribute
-                                    Console.WriteLine("Attribute:" & textReader.Name.ToString() & "," & textReader.Value.ToString())
-                                    currentkey = textReader.Value.ToString
+                                    Console.WriteLine("Attribute:" & textReader.Name & "," & textReader.Value)
+                                    currentkey = textReader.Value
 
                                 End While
                             End If
-                        ElseIf textReader.Name.ToString() = "segment" Then
+                        ElseIf textReader.Name = "segment" Then
 
-                        ElseIf textReader.Name.ToString() = "rundown" Then
+                        ElseIf textReader.Name = "rundown" Then
 
-                        ElseIf textReader.Name.ToString() = "pics" Then
+                        ElseIf textReader.Name = "pics" Then
 
-                        ElseIf textReader.Name.ToString() = "xml" Then
+                        ElseIf textReader.Name = "xml" Then
 
                         Else
                             bBreak = True
                         End If
 
                         nNumberOfElements += 1
-                        Console.WriteLine("Element:" & textReader.Name.ToString())
+                        Console.WriteLine("Element:" & textReader.Name)
 
                     Case XmlNodeType.Entity
-                        Console.WriteLine("Entity:" & textReader.Name.ToString())
+                        Console.WriteLine("Entity:" & textReader.Name)
                         nNumberOfEntity += 1
                     Case XmlNodeType.ProcessingInstruction
-                        Console.WriteLine("ProcessingInstruction:" & textReader.Name.ToString())
+                        Console.WriteLine("ProcessingInstruction:" & textReader.Name)
                         nNumberOfProcessingInstructions += 1
                     Case XmlNodeType.DocumentType
-                        Console.WriteLine("Document:" & textReader.Name.ToString())
+                        Console.WriteLine("Document:" & textReader.Name)
                         nNumberOfDoctype += 1
                     Case XmlNodeType.Whitespace
-                        Console.WriteLine("WhiteSpace:" & textReader.Name.ToString())
+                        Console.WriteLine("WhiteSpace:" & textReader.Name)
                         nNumberOfWhitespace += 1
 
                 End Select

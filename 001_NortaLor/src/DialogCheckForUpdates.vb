@@ -57,10 +57,10 @@ Public Class DialogCheckForUpdates
                 Dim i As Integer = u.description.IndexOf(vbCrLf)
                 tbDescription.Text = u.description
 
-                lblVersions.Text = "Current version: " & vers.ToString & "   New version: " & u.update_version
+                lblVersions.Text = "Current version: " & vers & "   New version: " & u.update_version
             Else
                 lblResult.Text = "No update available."
-                lblVersions.Text = "Current version: " & vers.ToString
+                lblVersions.Text = "Current version: " & vers
             End If
         Else
             lblResult.Text = "Update connection error"
@@ -76,7 +76,7 @@ Public Class DialogCheckForUpdates
         OK_Button.Enabled = enable
         mAllowClose = enable
     End Sub
-    Private Sub DialogPlayerScan_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub DialogCheckForUpdates_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If Not mAllowClose Then
             e.Cancel = True
         End If

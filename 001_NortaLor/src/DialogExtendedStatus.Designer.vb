@@ -36,7 +36,7 @@ Partial Class DialogExtendedStatus
         Me.pbState = New System.Windows.Forms.PictureBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.tbUpdateFilesOnPlayer = New System.Windows.Forms.TextBox()
+        Me.tbLastUpdated = New System.Windows.Forms.TextBox()
         Me.btnClearAll = New System.Windows.Forms.Button()
         Me.btnClearSelected = New System.Windows.Forms.Button()
         Me.lvFilesOnPlayer = New System.Windows.Forms.ListView()
@@ -183,16 +183,16 @@ Partial Class DialogExtendedStatus
         Me.Label2.TabIndex = 27
         Me.Label2.Text = "Current Template"
         '
-        'tbUpdateFilesOnPlayer
+        'tbLastUpdated
         '
-        Me.tbUpdateFilesOnPlayer.BorderStyle = System.Windows.Forms.BorderStyle.None
-        Me.tbUpdateFilesOnPlayer.Location = New System.Drawing.Point(320, 54)
-        Me.tbUpdateFilesOnPlayer.Name = "tbUpdateFilesOnPlayer"
-        Me.tbUpdateFilesOnPlayer.ReadOnly = True
-        Me.tbUpdateFilesOnPlayer.Size = New System.Drawing.Size(157, 13)
-        Me.tbUpdateFilesOnPlayer.TabIndex = 19
-        Me.tbUpdateFilesOnPlayer.TabStop = False
-        Me.tbUpdateFilesOnPlayer.Text = "?"
+        Me.tbLastUpdated.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.tbLastUpdated.Location = New System.Drawing.Point(320, 54)
+        Me.tbLastUpdated.Name = "tbLastUpdated"
+        Me.tbLastUpdated.ReadOnly = True
+        Me.tbLastUpdated.Size = New System.Drawing.Size(157, 13)
+        Me.tbLastUpdated.TabIndex = 19
+        Me.tbLastUpdated.TabStop = False
+        Me.tbLastUpdated.Text = "?"
         '
         'btnClearAll
         '
@@ -394,7 +394,7 @@ Partial Class DialogExtendedStatus
         Me.Controls.Add(Me.GroupBox1)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.lvFilesOnPlayer)
-        Me.Controls.Add(Me.tbUpdateFilesOnPlayer)
+        Me.Controls.Add(Me.tbLastUpdated)
         Me.Controls.Add(Me.tbTemplate)
         Me.Controls.Add(Me.btnClearAll)
         Me.Controls.Add(Me.Label4)
@@ -430,7 +430,7 @@ Partial Class DialogExtendedStatus
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents lblFilesOnPlayer As System.Windows.Forms.Label
-    Friend WithEvents tbUpdateFilesOnPlayer As System.Windows.Forms.TextBox
+    Friend WithEvents tbLastUpdated As System.Windows.Forms.TextBox
     Friend WithEvents tbState As System.Windows.Forms.TextBox
     Friend WithEvents pbState As System.Windows.Forms.PictureBox
     Friend WithEvents imgListStates As System.Windows.Forms.ImageList

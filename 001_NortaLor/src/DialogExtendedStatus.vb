@@ -37,8 +37,8 @@ Public Class DialogExtendedStatus
     Private lastCancelRequestHandler As CancelRequestHandler
 
     Private Delegate Sub AddMessageDelegate(ByVal msg As String)
-    Private Delegate Sub EnableOkButtonDelagate(ByVal enabled As Boolean)
-    Private Delegate Sub SetAutoModeMessagDelegate(ByVal eo As TNETLoader.TLEventObj)
+    Private Delegate Sub EnableOkButtonDelegate(ByVal enabled As Boolean)
+    Private Delegate Sub SetAutoModeMessageDelegate(ByVal eo As TNETLoader.TLEventObj)
 
     Private Sub OK_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -80,7 +80,7 @@ Public Class DialogExtendedStatus
 
     Public Sub EnableOKButton(ByVal enabled As Boolean)
         If Me.InvokeRequired Then
-            Dim d As New EnableOkButtonDelagate(AddressOf EnableOKButton)
+            Dim d As New EnableOkButtonDelegate(AddressOf EnableOKButton)
             Me.Invoke(d, New Object() {enabled})
         Else
             OK_Button.Enabled = enabled
@@ -97,7 +97,7 @@ Public Class DialogExtendedStatus
         End If
     End Sub
 
-    Private Sub DialogAutoMode_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DialogExtendedStatus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The initial message and title are used once and then cleared. SetTitle only has an
         ' effect if it is called before the form loads.
         If mInitialMessage <> "" Then
@@ -116,7 +116,7 @@ Public Class DialogExtendedStatus
 
         ' Status fields stay disabled until the first ETPlayerStatus event enables them.
         GroupBox1.Enabled = False
-        tbUpdateFilesOnPlayer.Enabled = False
+        tbLastUpdated.Enabled = False
         tbCurrentFile.Enabled = False
         tbTemplate.Enabled = False
         EnableFilesOnPlayer(False)
@@ -126,12 +126,9 @@ Public Class DialogExtendedStatus
 
     Public Sub SetAutoModeMessage(ByVal eo As TNETLoader.TLEventObj)
         If Me.InvokeRequired Then
-            Dim d As New SetAutoModeMessagDelegate(AddressOf SetAutoModeMessage)
+            Dim d As New SetAutoModeMessageDelegate(AddressOf SetAutoModeMessage)
             Me.Invoke(d, New Object() {eo})
         Else
-            Dim s As String
-            s = ""
-
             Select Case eo.EventType
                 Case TNETLoader.TLEventType.ETPlayerStatus
                     Dim ps As TNETLoader.PlayerStatus
@@ -161,9 +158,9 @@ Public Class DialogExtendedStatus
                         SetStatePicture("okay")
                     End If
 
-                    tbUpdateFilesOnPlayer.Text = eo.TimeStamp
+                    tbLastUpdated.Text = eo.TimeStamp
                     GroupBox1.Enabled = True
-                    tbUpdateFilesOnPlayer.Enabled = True
+                    tbLastUpdated.Enabled = True
                     tbCurrentFile.Enabled = True
                     tbTemplate.Enabled = True
 

@@ -84,12 +84,12 @@ Public Class DialogFileManager
 
     End Sub
 
-    Private Delegate Sub EnableOkButtonDelagate(ByVal enabled As Boolean)
+    Private Delegate Sub EnableOkButtonDelegate(ByVal enabled As Boolean)
 
     Public Sub EnableOKButton(ByVal enabled As Boolean)
 
         If Me.InvokeRequired Then
-            Me.Invoke(New EnableOkButtonDelagate(AddressOf EnableOKButton), New Object() {enabled})
+            Me.Invoke(New EnableOkButtonDelegate(AddressOf EnableOKButton), New Object() {enabled})
         Else
             Me.OK_Button.Enabled = enabled
             ' OK and Cancel are never enabled together. Cancel is usable only while an operation
@@ -107,7 +107,7 @@ Public Class DialogFileManager
 
     End Sub
 
-    Private Sub DialogAutoMode_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub DialogFileManager_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         If mInitialMessage <> "" Then
             tbMessages.AppendText(mInitialMessage + vbNewLine)
@@ -137,14 +137,13 @@ Public Class DialogFileManager
         PictureBox1.Visible = True
     End Sub
 
-    Private Delegate Sub SetAutoModeMessagDelegate(ByVal eo As TNETLoader.TLEventObj)
+    Private Delegate Sub SetAutoModeMessageDelegate(ByVal eo As TNETLoader.TLEventObj)
 
     Public Sub SetAutoModeMessage(ByVal eo As TNETLoader.TLEventObj)
 
         If Me.InvokeRequired Then
-            Me.Invoke(New SetAutoModeMessagDelegate(AddressOf SetAutoModeMessage), New Object() {eo})
+            Me.Invoke(New SetAutoModeMessageDelegate(AddressOf SetAutoModeMessage), New Object() {eo})
         Else
-            Dim state As String = ""
             Select Case eo.EventType
                 ' State events are received but ignored.
                 Case TNETLoader.TLEventType.ETState
@@ -183,8 +182,6 @@ Public Class DialogFileManager
     End Sub
 
     Private Sub PopulateFileList(ByVal fl As SmartFileList)
-        Dim selectedItem As String = ""
-
         lvFilesOnPlayer.Items.Clear()
 
         If fl.Count <> 0 Then

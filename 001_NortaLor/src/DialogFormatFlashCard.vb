@@ -34,8 +34,8 @@ Public Class DialogFormatFlashCard
 
         Dim pd As PlayerDataObj
         pd = PlayerDataObj.Instance
-        Dim ht As Generic.List(Of PlayerObj) = pd.GetPlayerObjList
-        For Each po As PlayerObj In ht
+        Dim players As Generic.List(Of PlayerObj) = pd.GetPlayerObjList
+        For Each po As PlayerObj In players
             cbPlayer.Items.Add(New PlayerItem(po))
         Next
 
@@ -71,8 +71,7 @@ Public Class DialogFormatFlashCard
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim t As HelpNavigator = HelpNavigator.Topic
-        Help.ShowHelp(Me, My.Forms.Main.HelpProvider1.HelpNamespace, t, "tools_format_cf_card.htm")
+        Help.ShowHelp(Me, My.Forms.Main.HelpProvider1.HelpNamespace, HelpNavigator.Topic, "tools_format_cf_card.htm")
     End Sub
 
     Private Sub btnStartFormat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStartFormat.Click
@@ -105,10 +104,10 @@ Public Class DialogFormatFlashCard
         ' dialog.
         Loader.SetTLEventHandler(AddressOf ExtStatusTlEvent)
 
-        Dim eo As New TNETLoader.FormatMediaData
+        Dim fmd As New TNETLoader.FormatMediaData
 
-        eo.PlayerIP = cbPlayer.Text
-        Loader.PerformAction("FORMAT_MEDIA", eo)
+        fmd.PlayerIP = cbPlayer.Text
+        Loader.PerformAction("FORMAT_MEDIA", fmd)
 
     End Sub
 

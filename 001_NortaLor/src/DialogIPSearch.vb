@@ -39,7 +39,6 @@ Public Class DialogIPSearch
     End Sub
 
     Private Sub btnScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnScan.Click
-        Dim strIPAddress As String
         Dim strEthernetAdapters() As String
 
         tbMessages.Clear()
@@ -47,7 +46,6 @@ Public Class DialogIPSearch
 
         ProgressBar1.Value = 0
         Dim adapters() As IPAddress = NetworkUtils.GetLocalIPs()
-        strIPAddress = ""
 
         ' Buttons must be re-enabled here, or Stop would stay active and the dialog could never
         ' close.
@@ -150,29 +148,28 @@ Public Class DialogIPSearch
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim helpNav As HelpNavigator = HelpNavigator.Topic
-        Help.ShowHelp(Me, Main.HelpProvider1.HelpNamespace, helpNav, "player_search_utility.htm")
+        Help.ShowHelp(Me, Main.HelpProvider1.HelpNamespace, HelpNavigator.Topic, "player_search_utility.htm")
     End Sub
 
     Private Sub btnAddPlayers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddPlayers.Click
         Dim n As Integer
 
-        For Each ipaddr As IPSearch.IPMacObj In ips.IPMacPairList
+        For Each ipMac As IPSearch.IPMacObj In ips.IPMacPairList
             ' Once the limit is hit, the remaining found players are not added.
             If Main.PlayerLimitReached Then
                 Exit For
             End If
 
             Dim data As PlayerDataObj = PlayerDataObj.Instance
-            Dim newName As String = "scanned: " & ipaddr.IP
+            Dim newName As String = "scanned: " & ipMac.IP
             ' Only players the store actually accepted are reported; existing addresses are
             ' skipped.
-            If data.AddPlayer(ipaddr.IP, newName, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING) Then
-                Dim player As PlayerObj = New PlayerObj(newName, ipaddr.IP)
+            If data.AddPlayer(ipMac.IP, newName, PlayerDataObj.AddPlayerOpt.SKIP_IF_EXISTING) Then
+                Dim player As PlayerObj = New PlayerObj(newName, ipMac.IP)
 
                 ' An earlier entry with the same IP is removed so each address appears once.
                 For n = 0 To mNewPlayerList.Count - 1
-                    If mNewPlayerList(n).IPAddress = ipaddr.IP Then
+                    If mNewPlayerList(n).IPAddress = ipMac.IP Then
                         mNewPlayerList.RemoveAt(n)
                         Exit For
                     End If

@@ -51,7 +51,7 @@ Public Class DialogStatus
         End If
     End Sub
 
-    Private Delegate Sub EnableOkButtonDelagate(enabled As Boolean)
+    Private Delegate Sub EnableOkButtonDelegate(enabled As Boolean)
     ''' <summary>
     ''' OK and Cancel are always opposite. Either value swaps the two overlapping pictures to the
     ''' finished state.
@@ -59,7 +59,7 @@ Public Class DialogStatus
     Public Sub EnableOKButton(enabled As Boolean)
 
         If Me.InvokeRequired Then
-            Me.Invoke(New EnableOkButtonDelagate(AddressOf EnableOKButton), New Object() {enabled})
+            Me.Invoke(New EnableOkButtonDelegate(AddressOf EnableOKButton), New Object() {enabled})
         Else
             Me.OK_Button.Enabled = enabled
             Me.btnCancel.Enabled = Not enabled

@@ -90,7 +90,7 @@ Public Class UDPSession
     Public Sub SendData(ByVal data As Byte(), ByVal length As Integer, ByVal IP As String, ByVal Port As Integer)
         Try
             myUdpClient.Send(data, length, IP, Port)
-            StartReceiveTimout()
+            StartReceiveTimeout()
         Catch ex As Exception
             If Not IsNothing(Receiver) Then
                 Dim bytes As Byte() = {}
@@ -115,7 +115,7 @@ Public Class UDPSession
             Try
                 ' Blocks until a message returns on this socket from a remote host.
                 ResponseData = myUdpClient.Receive(RemoteIpEndPoint)
-                StopReceiveTimout()
+                StopReceiveTimeout()
                 If Not IsNothing(Receiver) Then
                     Receiver(ResponseData, RemoteIpEndPoint.Address.ToString, RemoteIpEndPoint.Port)
                 End If
@@ -135,21 +135,21 @@ Public Class UDPSession
         End While
     End Sub
 
-    Private Sub StartReceiveTimout()
+    Private Sub StartReceiveTimeout()
         If bUseTimer Then
             ' AutoReset is left at its default, so the timer keeps firing until it is stopped.
             UdpTimer.Start()
         End If
     End Sub
 
-    Private Sub ResetReceiveTimout()
+    Private Sub ResetReceiveTimeout()
         If bUseTimer = True And UdpTimer.Enabled = True Then
             UdpTimer.Stop()
             UdpTimer.Start()
         End If
     End Sub
 
-    Private Sub StopReceiveTimout()
+    Private Sub StopReceiveTimeout()
         UdpTimer.Stop()
     End Sub
 

@@ -502,10 +502,7 @@ CHECK_CANCEL:
         Dim PL As System.Collections.Generic.List(Of PlayerObj) = DD.players
 
         Dim player As PlayerObj
-        Dim myhttpserver_port As Integer
         Dim sTmp As String
-        Dim sTmp2 As String = ""
-        Dim sFileSourcePath As String = ""
         Dim sFileDestPath As String
         Dim fl_game As SmartFileList
         Dim fl_existing As SmartFileList
@@ -515,8 +512,6 @@ CHECK_CANCEL:
         Dim fi_source As System.IO.FileInfo
         Dim fi_dest As System.IO.FileInfo
         Dim serverRedirector As CLWebServer.HTTPRedirector
-        Dim fl_StringList As List(Of String)
-        Dim serverPlayList As WOEPlaylist
         Dim dPlayListFullPath As Dictionary(Of String, String)
         Dim local_play_list_file_name As String
         Dim local_play_list_full_file_path As String
@@ -528,8 +523,6 @@ CHECK_CANCEL:
         sl_allowed_files = New SmartFileList
         ' Created once for the whole run and added to for each player.
         serverRedirector = New CLWebServer.HTTPRedirector(DD.serverFilePath)
-        fl_StringList = New List(Of String)
-        serverPlayList = New WOEPlaylist
         For Each player In PL
 
             If player.PlayerName.Length Then
@@ -3059,7 +3052,6 @@ CHECK_CANCEL:
     Private Sub RunLoadXAPP(ByVal cfg As loadXAPP)
         Dim sURL As String
         Dim sSNMPText As String
-        Dim sFullAddress As String
         Dim rvalue As Integer = 0
         Dim player As PlayerObj = cfg.player
         Dim serverRedirector As New CLWebServer.HTTPRedirector("")
